@@ -1,0 +1,40 @@
+using System;
+
+namespace SetupHelper
+{
+    public class SQLPara_NpEnabled : SQLPara
+    {
+        public enum ValueDef
+        {
+            Disable = 0,
+            Enable = 1
+        };
+        public ValueDef Value { get; set; }
+        public SQLPara_NpEnabled(string val)
+            : base(SQLParaDef.NPENABLED, val, SQLParaCategory.NetworkCfg)
+        {
+            // Only the exact string "1" enables named pipes; any other text, including null, gives
+            // Disable.
+            if (val == "1")
+            {
+                Value = ValueDef.Enable;
+            }
+            else
+            {
+                Value = ValueDef.Disable;
+            }
+        }
+        public SQLPara_NpEnabled()
+            : this("1")
+        {
+        }
+        protected override string ValueText
+        {
+            get
+            {
+                // Emits the numeric enum value, so Enable renders as "1" and Disable as "0".
+                return Convert.ToInt32(Value).ToString();
+            }
+        }
+    }
+}
