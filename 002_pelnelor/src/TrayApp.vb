@@ -133,6 +133,9 @@ Public Module TrayApp
             frmMain1 = Nothing
         End If
         AppIcon.Icon = Nothing
+        ' Takes the icon out of the tray now: under Mono an icon still shown when the process
+        ' ends is removed by its finalizer after the display is gone, which aborts the process.
+        AppIcon.Visible = False
         If bCursorIsAppStart Then
             Dim iSetCursorResult As Integer
             ' Win98 gets the arrow handle back, and other systems are passed the AppStarting

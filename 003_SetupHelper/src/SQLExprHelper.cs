@@ -433,7 +433,7 @@ namespace SetupHelper
                 clp.Add(new SQLPara_InstanceID("VALRARIA"));
             }
             clp.Add(new SQLPara_IsSvcAccount());
-            clp.Add(new SQLPara_GeneralNoValue(SQLParaDef.Q, SQLParaCategory.Control));
+            clp.Add(new SQLPara_GeneralNoValue(SQLParaDef.Quiet, SQLParaCategory.Control));
             clp.Add(new SQLPara_SkipRules(null));
 
             // Caller-supplied values replace the defaults, while the fixed order of clp is kept.
@@ -474,7 +474,7 @@ namespace SetupHelper
             }
             clp.Add(new SQLPara_SkipRules(null));
             clp.Add(new SQLPara_GeneralNoValue(SQLParaDef.IACCEPTSQLSERVERLICENSETERMS, SQLParaCategory.Control));
-            clp.Add(new SQLPara_GeneralNoValue(SQLParaDef.QS, SQLParaCategory.Control));
+            clp.Add(new SQLPara_GeneralNoValue(SQLParaDef.QuietSimple, SQLParaCategory.Control));
 
             List<SQLPara> finalPara = GetFinalSetupParameters(clp, paraList);
             int i = ExecSetup(setupFile, GetSetupArgs(finalPara), printArgsOnly);

@@ -1,0 +1,10 @@
+namespace SetupHelper
+{
+    public class SQLPara_AddCurrentUserAsSQLAdmin : SQLPara
+    {
+        public SQLPara_AddCurrentUserAsSQLAdmin()
+            : base(SQLParaDef.ADDCURRENTUSERASSQLADMIN, "True", SQLParaCategory.DbEngine)
+        {
+        }
+    }
+}
