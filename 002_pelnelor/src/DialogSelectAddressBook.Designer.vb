@@ -91,6 +91,7 @@ Partial Class DialogSelectAddressBook
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
+        Me.KeyPreview = True
         Me.Name = "DialogSelectAddressBook"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent

@@ -37,20 +37,20 @@ Public Class FormResendWaitNext
     Private Sub ButtonResend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonResend.Click
         ' Yes means resend, No means process next and Cancel means wait, matching the defaults in
         ' OnClosing.
-        DialogResult = System.Windows.Forms.DialogResult.Yes
         bDefault = False
+        DialogResult = System.Windows.Forms.DialogResult.Yes
         Close()
     End Sub
 
     Private Sub ButtonWait_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonWait.Click
-        DialogResult = System.Windows.Forms.DialogResult.Cancel
         bDefault = False
+        DialogResult = System.Windows.Forms.DialogResult.Cancel
         Close()
     End Sub
 
     Private Sub ButtonNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonNext.Click
-        DialogResult = System.Windows.Forms.DialogResult.No
         bDefault = False
+        DialogResult = System.Windows.Forms.DialogResult.No
         Close()
     End Sub
 

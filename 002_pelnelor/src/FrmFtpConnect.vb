@@ -75,6 +75,6 @@ Public Class FrmFtpConnect
     End Sub
 
     Private Sub FrmFtpConnect_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.Text = "Retry FTP Server Connect"
+        If bRetry Then Me.Text = "Retry FTP Server Connect"
     End Sub
 End Class

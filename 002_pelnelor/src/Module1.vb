@@ -687,6 +687,25 @@ Module Module1
         DoAddressBookMaintenanceW = iRes
     End Function
 
+    ''' <summary>
+    ''' Verifies the address book; iOptions as frmVerificationType sets iVerificationOptions (1 verify
+    ''' only, 0 verify and recover). sOutcome is the report frmABVerifOutcome shows.
+    ''' </summary>
+    Function VerifyAddressBookW(ByVal sAddress As String, ByVal iOptions As Integer, ByRef sOutcome As String) As Integer
+        Dim iRes As Integer = VARIABLE_INTEGER_INITIALVALUE
+
+        Try
+            iRes = maxE.VerifyAddressBook(iLoginId, sAddress, iOptions, sOutcome)
+        Catch ex As Exception
+            LogException(ex.Message, "VerifyAddressBookW")
+        Finally
+            If iRes <> 0 Then
+                LogComFnctError(iRes, "VerifyAddressBookW")
+            End If
+        End Try
+        VerifyAddressBookW = iRes
+    End Function
+
     Function GetEmailOptsW(ByRef iMaxPckSize As Integer, _
                      ByRef bPartialPckWarn As Boolean, _
                      ByRef b7BitIntFormat As Boolean) As Integer

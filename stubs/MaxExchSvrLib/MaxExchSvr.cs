@@ -18,9 +18,9 @@ namespace MaxExchSvrLib
     {
         private const int OK = 0, BadLogin = 1, NotFound = 2, Busy = 3;
         // CURRENTSTATE_ values of the server manager's Module1
-        private const int Idle = 1, Paused = 2, Synchronizing = 4, ABMaintenance = 5, ImportInitialList = 6, MessageBox = 8;
+        private const int Idle = 1, Paused = 2, Synchronizing = 4, ABMaintenance = 5, ImportInitialList = 6, MessageBox = 8, ABVerification = 10;
         // EVENT_CURRENTSTATE_SOURCE_ values of Module1, passed as the event id
-        private const int SrcSync = 4, SrcPause = 2, SrcResume = 22, SrcImportList = 6, SrcABMaint = 5, SrcImportPacket = 7;
+        private const int SrcSync = 4, SrcPause = 2, SrcResume = 22, SrcImportList = 6, SrcABMaint = 5, SrcImportPacket = 7, SrcUnknown = -1;
         // DialogResult values FormResendWaitNext gives: Yes resend, No process next, Cancel wait
         private const int Resend = 6, ProcessNext = 7;
 
@@ -195,10 +195,10 @@ namespace MaxExchSvrLib
             if (!LoggedIn(lLoginId)) return BadLogin;
             if (!BookExists(sAddressBook)) return NotFound;
             string book = Book(sAddressBook);
-            sSncAB = DataFile.Get(book, "dsn");
-            sSncDb = DataFile.Get(book, "server");
+            sSncAB = sAddressBook;
+            sSncDb = DataFile.Get(book, "dsn");
             lSncABID = DataFile.GetInt(book, "id");
-            sSncAddr = DataFile.Get(book, "lastsync");
+            sSncAddr = DataFile.Get(book, "server");
             sSncRems = string.Join(", ", DataFile.Rows(book, "connected").Select(r => r[0]));
             return OK;
         }
@@ -537,11 +537,12 @@ namespace MaxExchSvrLib
             return answer;
         }
 
-        /// <summary>Starts work on a thread of its own, as the service does, once the server is idle.</summary>
-        private static int Start(int lLoginId, string sAddressBook, int source, int busyState, Action<string> work)
+        /// <summary>Starts work on a thread of its own, as the service does, once the server is idle; an empty name is every address book in turn.</summary>
+        private static int Start(int lLoginId, string sAddressBook, int source, int busyState, Action<string, string> work)
         {
             if (!LoggedIn(lLoginId)) return BadLogin;
-            if (!BookExists(sAddressBook)) return NotFound;
+            List<string> names = string.IsNullOrEmpty(sAddressBook) ? DataFile.Sections(DataFile.AddressBookPrefix).ToList() : new List<string> { sAddressBook };
+            if (!names.All(BookExists)) return NotFound;
             lock (Gate)
             {
                 if (State != Idle) return Busy;
@@ -550,7 +551,7 @@ namespace MaxExchSvrLib
             Events.RaiseEvent_CurrentState(source, busyState);
             var thread = new Thread(() =>
             {
-                try { work(Book(sAddressBook)); }
+                try { foreach (string name in names) work(Book(name), name); }
                 catch (Exception ex) { Events.RaiseEvent_Status(source, ex.Message); }
                 finally { SetState(source, Idle); }
             });
@@ -576,13 +577,15 @@ namespace MaxExchSvrLib
         /// <summary>Synchronizes an address book. Where missingpacket names a packet, the clients choose: resend it, wait for it, or process the next one.</summary>
         public int Sync(int lLoginId, string sAddress)
         {
-            return Start(lLoginId, sAddress, SrcSync, Synchronizing, book =>
+            return Start(lLoginId, sAddress, SrcSync, Synchronizing, (book, name) =>
             {
-                Events.RaiseEvent_Status(SrcSync, "Synchronizing " + sAddress);
+                Events.RaiseEvent_Status(SrcSync, "Synchronizing " + name);
                 int missing = DataFile.GetInt(book, "missingpacket");
                 if (missing > 0)
                 {
-                    int answer = Ask(SrcSync, "Packet no. " + missing + " of " + sAddress + " has not arrived. Resend it, wait for it, or process the next packet (no. " + (missing + 1) + ")?");
+                    string[] site = DataFile.Rows(book, "site").FirstOrDefault() ?? new string[0];
+                    Events.RaiseEvent_ProcessSiteInfo(SrcSync, name, Str(site, 0), Int(site, 1), missing);
+                    int answer = Ask(SrcSync, "Packet no. " + missing + " of " + name + " has not arrived. Resend it, wait for it, or process the next packet (no. " + (missing + 1) + ")?");
                     if (answer != ProcessNext)
                     {
                         Events.RaiseEvent_Status(SrcSync, answer == Resend ? "Resend of packet no. " + missing + " requested" : "Waiting for packet no. " + missing);
@@ -591,14 +594,14 @@ namespace MaxExchSvrLib
                     DataFile.Set(book, "missingpacket", 0);
                     DataFile.Set(book, "nextpacket", missing + 1);
                 }
-                ProcessSites(SrcSync, book, sAddress, 0, "lastsync");
-                Events.RaiseEvent_Status(SrcSync, "Synchronization of " + sAddress + " complete");
+                ProcessSites(SrcSync, book, name, 0, "lastsync");
+                Events.RaiseEvent_Status(SrcSync, "Synchronization of " + name + " complete");
             });
         }
 
         public int AddressBookMaintenance(int lLoginId, string sAddress, int lSiteTeamId)
         {
-            return Start(lLoginId, sAddress, SrcABMaint, ABMaintenance, book =>
+            return Start(lLoginId, sAddress, SrcABMaint, ABMaintenance, (book, name) =>
             {
                 Events.RaiseEvent_Status(SrcABMaint, "Address book maintenance of " + sAddress);
                 ProcessSites(SrcABMaint, book, sAddress, lSiteTeamId, "lastmaintenance");
@@ -606,11 +609,40 @@ namespace MaxExchSvrLib
             });
         }
 
+        /// <summary>
+        /// Verifies an address book while the server is in the verification state: every connected site is one of its
+        /// sites, and no packet is missing. lOptions 1 only verifies; 0 also recovers, asking for a resend of a missing
+        /// packet. The outcome is the report; the time is kept as lastverification.
+        /// </summary>
+        public int VerifyAddressBook(int lLoginId, string sAddress, int lOptions, ref string sOutcome)
+        {
+            if (!LoggedIn(lLoginId)) return BadLogin;
+            if (!BookExists(sAddress)) return NotFound;
+            lock (Gate)
+            {
+                if (State != Idle) return Busy;
+                state = ABVerification;
+            }
+            Events.RaiseEvent_CurrentState(SrcUnknown, ABVerification);
+            string book = Book(sAddress);
+            var sites = DataFile.Rows(book, "site").Select(r => r[0]).ToList();
+            var report = new List<string> { "Address book " + sAddress + ": " + sites.Count + " sites, "
+                + DataFile.Rows(book, "connected").Count + " connected sites, " + DataFile.Rows(book, "synchronized").Count + " synchronized address books." };
+            report.AddRange(DataFile.Rows(book, "connected").Where(r => !sites.Contains(r[0])).Select(r => "Connected site " + r[0] + " is not a site of the address book."));
+            int missing = DataFile.GetInt(book, "missingpacket");
+            if (missing > 0) report.Add("Packet no. " + missing + " is missing." + (lOptions == 0 ? " Its resend has been requested." : ""));
+            if (report.Count == 1) report.Add("No errors found.");
+            DataFile.Set(book, "lastverification", DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss"));
+            sOutcome = string.Join(Environment.NewLine, report);
+            SetState(SrcUnknown, Idle);
+            return OK;
+        }
+
         public int ImportLstInitialDistLst(int lLoginId, string sAddress, int lSeqNo)
         {
             string[] favorite = BookExists(sAddress) ? DataFile.Rows(Book(sAddress), "favorite").FirstOrDefault(r => Int(r, 0) == lSeqNo) : null;
             if (LoggedIn(lLoginId) && favorite == null) return NotFound;
-            return Start(lLoginId, sAddress, SrcImportList, ImportInitialList, book =>
+            return Start(lLoginId, sAddress, SrcImportList, ImportInitialList, (book, name) =>
             {
                 Events.RaiseEvent_Status(SrcImportList, "Importing list " + Str(favorite, 1) + " into " + sAddress);
                 ProcessSites(SrcImportList, book, sAddress, 0, "lastimport");
@@ -621,7 +653,7 @@ namespace MaxExchSvrLib
         public int ImportPacket(int lLoginId, string sAddressBook, string sPackPath)
         {
             if (LoggedIn(lLoginId) && !System.IO.File.Exists(sPackPath)) return NotFound;
-            return Start(lLoginId, sAddressBook, SrcImportPacket, Synchronizing, book =>
+            return Start(lLoginId, sAddressBook, SrcImportPacket, Synchronizing, (book, name) =>
             {
                 Events.RaiseEvent_Status(SrcImportPacket, "Importing packet " + sPackPath);
                 Events.RaiseEvent_Progress(SrcImportPacket, 100);

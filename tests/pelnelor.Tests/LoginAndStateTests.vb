@@ -19,13 +19,14 @@ Public Class LoginAndStateTests
 
     <Fact>
     Public Sub LoginWithTheEncryptedPasswordSetsTheLoginId()
-        Dim main As New frmMain
-        iLoginId = 0
-        Assert.Equal(0, LoginW("TESTER", Encrypted("secret")))
-        Assert.NotEqual(0, iLoginId)
-        ' The server accepts the id in later calls.
-        Assert.Equal(0, GetServerTypeW(0))
-        Assert.Equal(1, LoginW("TESTER", Encrypted("wrong")))
+        Using main As New frmMain
+            iLoginId = 0
+            Assert.Equal(0, LoginW("TESTER", Encrypted("secret")))
+            Assert.NotEqual(0, iLoginId)
+            ' The server accepts the id in later calls.
+            Assert.Equal(0, GetServerTypeW(0))
+            Assert.Equal(1, LoginW("TESTER", Encrypted("wrong")))
+        End Using
     End Sub
 
     <Fact>
@@ -50,13 +51,14 @@ Public Class LoginAndStateTests
 
     <Fact>
     Public Sub CurrentStateFromTheServerReachesTheMainWindow()
-        Dim main As New frmMain
-        Assert.Equal(0, LoginW("TESTER", Encrypted("secret")))
-        Assert.Equal(0, PauseW())
-        Assert.Equal(CURRENTSTATE_PAUSED, iCurrentState)
-        Assert.Equal("Paused", main.lblState.Text)
-        Assert.Equal(0, ResumeW())
-        Assert.Equal(CURRENTSTATE_IDLE, iCurrentState)
-        Assert.True(bServerReady)
+        Using main As New frmMain
+            Assert.Equal(0, LoginW("TESTER", Encrypted("secret")))
+            Assert.Equal(0, PauseW())
+            Assert.Equal(CURRENTSTATE_PAUSED, iCurrentState)
+            Assert.Equal("Paused", main.lblState.Text)
+            Assert.Equal(0, ResumeW())
+            Assert.Equal(CURRENTSTATE_IDLE, iCurrentState)
+            Assert.True(bServerReady)
+        End Using
     End Sub
 End Class
