@@ -30,7 +30,7 @@ namespace MaxExchEventsLib
     }
 
     [ClassInterface(ClassInterfaceType.None)]
-    public sealed class MaxExchEventsObject : MaxExchEvents, IDisposable
+    public sealed class MaxExchEventsObject : MaxExchEvents
     {
         private readonly IMaxExchRaiseEvents com = new MaxExchEventsClass();
         private IMaxExchEvents_EventProvider provider;
@@ -54,12 +54,6 @@ namespace MaxExchEventsLib
         public event IMaxExchEvents_ProcessSiteInfoEventHandler ProcessSiteInfo { add { Events.add_ProcessSiteInfo(value); } remove { Events.remove_ProcessSiteInfo(value); } }
         public event IMaxExchEvents_OpenMessageBoxEventHandler OpenMessageBox { add { Events.add_OpenMessageBox(value); } remove { Events.remove_OpenMessageBox(value); } }
         public event IMaxExchEvents_CloseMessageBoxEventHandler CloseMessageBox { add { Events.add_CloseMessageBox(value); } remove { Events.remove_CloseMessageBox(value); } }
-
-        public void Dispose()
-        {
-            lock (this) { if (provider != null) { provider.Dispose(); provider = null; } }
-            Marshal.ReleaseComObject(com);
-        }
     }
 
     internal sealed partial class IMaxExchEvents_EventProvider

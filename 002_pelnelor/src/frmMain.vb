@@ -54,7 +54,8 @@ Public Class frmMain
         If Not bLoginSuccessful Then
             Dim dlgLogin As New frmLogin
             If dlgLogin.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then
-                ExitApp()
+                ' Ends the program once Load has returned: a form cannot close while it loads.
+                Me.BeginInvoke(New MethodInvoker(AddressOf ExitApp))
                 Exit Sub
             End If
             bLoginSuccessful = True
@@ -119,7 +120,6 @@ Public Class frmMain
     Private Sub tmrAlive_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrAlive.Tick
         Dim iState As Integer
         tmrAlive.Stop()
-        iCurrentStateSource = EVENT_CURRENTSTATE_SOURCE_DIRECTCALLTOGETCURRENTSTATEFUNCTION
         If GetCurrentStateW(iState) = 0 Then
             ShowCurrentState(iState)
             tmrAlive.Start()

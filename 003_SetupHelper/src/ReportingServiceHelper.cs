@@ -34,7 +34,7 @@ namespace SetupHelper
 
         private const string wmiNamespace_Base = @"\root\Microsoft\SqlServer\ReportServer\RS_{0}\v";
 
-        private const string SqlInstanceName = "MAXIMIZER";
+        private const string SqlInstanceName = "VALRARIA";
 
         public static string ConnectionString
         {

@@ -14,12 +14,9 @@ namespace SetupHelper
 
         public SQLParaDef Parameter { get; private set; }
 
-        public SQLParaCategory Category { get; private set; }
-
         protected SQLPara(SQLParaDef paraDef, string value, SQLParaCategory category)
         {
             Parameter = paraDef;
-            Category = category;
             m_RawValue = value;
             m_HasValue = true;
         }
@@ -27,7 +24,6 @@ namespace SetupHelper
         protected SQLPara(SQLParaDef paraDef, SQLParaCategory category)
         {
             Parameter = paraDef;
-            Category = category;
         }
 
         protected virtual string ValueText
@@ -52,8 +48,8 @@ namespace SetupHelper
         }
 
         /// <summary>
-        /// Parses "/NAME" or "/NAME=value" (value possibly quoted); names ignore case and /Q, /QS
-        /// stand for Quiet, QuietSimple. Returns null for a name that is not a SQLParaDef.
+        /// Parses "/NAME" or "/NAME=value"; names ignore case and /Q, /QS stand for Quiet, QuietSimple.
+        /// Returns null for a name that is not a SQLParaDef, and for a FEATURES list with no known feature.
         /// </summary>
         public static SQLPara GetParameter(string item)
         {
@@ -65,12 +61,6 @@ namespace SetupHelper
             {
                 name = text.Substring(0, eq);
                 value = text.Substring(eq + 1);
-                if (value.Length >= 2 && value.StartsWith("\"") && value.EndsWith("\""))
-                {
-                    value = value.Substring(1, value.Length - 2);
-                    int trailing = value.Length - value.TrimEnd('\\').Length;
-                    value = value.Substring(0, value.Length - trailing / 2);
-                }
             }
 
             SQLParaDef paraDef;
@@ -95,7 +85,8 @@ namespace SetupHelper
             switch (paraDef)
             {
                 case SQLParaDef.FEATURES:
-                    return new SQLPara_Feature(value);
+                    SQLPara_Feature features = new SQLPara_Feature(value);
+                    return features.Values.Count > 0 ? features : null;
                 case SQLParaDef.PRINTARGSONLY:
                     return new SQLPara_GeneralNoValue(paraDef, SQLParaCategory.Control);
                 case SQLParaDef.TCPENABLED:
@@ -113,33 +104,9 @@ namespace SetupHelper
             }
             if (value == null)
             {
-                return new SQLPara_GeneralNoValue(paraDef, GetCategory(paraDef));
+                return new SQLPara_GeneralNoValue(paraDef, SQLParaCategory.Control);
             }
-            return new SQLPara(paraDef, value, GetCategory(paraDef));
-        }
-
-        /// <summary>
-        /// The category is the region of SQLParaDef that holds the parameter.
-        /// </summary>
-        private static SQLParaCategory GetCategory(SQLParaDef paraDef)
-        {
-            if (paraDef <= SQLParaDef.HIDECONSOLE || paraDef >= SQLParaDef.SKIPRULES)
-                return SQLParaCategory.Control;
-            if (paraDef <= SQLParaDef.AGTSVCSTARTUPTYPE)
-                return SQLParaCategory.Agent;
-            if (paraDef == SQLParaDef.BROWSERSVCSTARTUPTYPE)
-                return SQLParaCategory.Browser;
-            if (paraDef <= SQLParaDef.SQLSYSADMINACCOUNTS)
-                return SQLParaCategory.DbEngine;
-            if (paraDef <= SQLParaDef.FILESTREAMSHARENAME)
-                return SQLParaCategory.FileStream;
-            if (paraDef == SQLParaDef.FTSVCACCOUNT)
-                return SQLParaCategory.FullText;
-            if (paraDef == SQLParaDef.ISSVCACCOUNT)
-                return SQLParaCategory.Integration;
-            if (paraDef <= SQLParaDef.TCPENABLED)
-                return SQLParaCategory.NetworkCfg;
-            return SQLParaCategory.Reporting;
+            return new SQLPara(paraDef, value, SQLParaCategory.Control);
         }
     }
 }

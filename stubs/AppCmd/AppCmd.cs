@@ -39,7 +39,6 @@ static class AppCmd
         List<string> adds = args.Skip(2).Where(a => a.StartsWith("/+")).Select(a => a.Substring(2)).ToList();
         Dictionary<string, string> p = args.Skip(2).Where(a => a.StartsWith("/") && !a.StartsWith("/+") && a.Contains(":"))
             .ToDictionary(a => a.Substring(1, a.IndexOf(':') - 1), a => a.Substring(a.IndexOf(':') + 1), StringComparer.OrdinalIgnoreCase);
-        bool xml = args.Any(a => String.Equals(a, "/xml", StringComparison.OrdinalIgnoreCase));
         string siteName = id == null ? Get(p, "site.name") : id.Split('/')[0];
         XElement site = sites.Elements("site").FirstOrDefault(s => Same((string)s.Attribute("name"), siteName));
 
@@ -70,7 +69,7 @@ static class AppCmd
                 Console.WriteLine("SITE object \"{0}\" deleted", id);
                 break;
             case "list site":
-                Print(xml, sites.Elements("site").Select(s => new XElement("SITE", new XAttribute("SITE.NAME", (string)s.Attribute("name")),
+                Print(sites.Elements("site").Select(s => new XElement("SITE", new XAttribute("SITE.NAME", (string)s.Attribute("name")),
                     new XAttribute("SITE.ID", (string)s.Attribute("id")), new XAttribute("bindings", String.Join(",",
                     s.Descendants("binding").Select(b => b.Attribute("protocol").Value + "/" + b.Attribute("bindingInformation").Value))),
                     new XAttribute("state", "Started"))));
@@ -103,7 +102,7 @@ static class AppCmd
                 }
                 break;
             case "list vdir":
-                Print(xml, sites.Elements("site").SelectMany(s => s.Elements("application").SelectMany(a => a.Elements("virtualDirectory").Select(v =>
+                Print(sites.Elements("site").SelectMany(s => s.Elements("application").SelectMany(a => a.Elements("virtualDirectory").Select(v =>
                 {
                     string appName = s.Attribute("name").Value + a.Attribute("path").Value;
                     return new XElement("VDIR", new XAttribute("VDIR.NAME", appName.TrimEnd('/') + v.Attribute("path").Value),
@@ -178,18 +177,9 @@ static class AppCmd
         return String.Equals(a, b, StringComparison.OrdinalIgnoreCase);
     }
 
-    static void Print(bool xml, IEnumerable<XElement> items)
+    static void Print(IEnumerable<XElement> items)
     {
-        if (xml)
-        {
-            Console.WriteLine(new XElement("appcmd", items));
-            return;
-        }
-        foreach (XElement item in items)
-        {
-            Console.WriteLine("{0} \"{1}\" ({2})", item.Name, item.Attributes().First().Value,
-                String.Join(",", item.Attributes().Skip(1).Select(a => a.Name + ":" + a.Value)));
-        }
+        Console.WriteLine(new XElement("appcmd", items));
     }
 
     static int Fail(int code, string message)

@@ -108,6 +108,17 @@ namespace MaxExchSvrLib
             }
         }
 
+        /// <summary>Replaces the index-th row of a repeated key.</summary>
+        internal static void SetRow(string section, string key, int index, string value)
+        {
+            lock (Gate)
+            {
+                int end;
+                Lines[Find(section, key, out end)[index]] = key + "=" + value;
+                File.WriteAllLines(FilePath, Lines);
+            }
+        }
+
         internal static void Set(string section, string key, object value)
         {
             string text = value is bool ? ((bool)value ? "1" : "0") : Convert.ToString(value);

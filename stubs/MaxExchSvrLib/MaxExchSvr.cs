@@ -242,30 +242,55 @@ namespace MaxExchSvrLib
             return OK;
         }
 
-        /// <summary>Transport addresses are kept per address book (an empty name: the current database) as transport.id.type=address|address2|password.</summary>
+        /// <summary>
+        /// A synchronized address book's transport is kept in its synchronized= row (address, address2,
+        /// ports and, as an eighth field, the encrypted password). The row is found by its address book
+        /// id (hex) in the named address book, or in any address book for an empty name.
+        /// </summary>
         public int SetTransportAddress(int lLoginId, string sAddressBook, int lAddrBkId, int lAddrType, string sAddress, string sAddress2, string sPwd)
         {
-            string book = "";
             if (!LoggedIn(lLoginId)) return BadLogin;
-            GetDatabaseDescription(lLoginId, ref book);
-            if (!string.IsNullOrEmpty(sAddressBook)) book = sAddressBook;
-            if (!BookExists(book)) return NotFound;
-            DataFile.Set(Book(book), "transport." + lAddrBkId + "." + lAddrType, sAddress + "|" + sAddress2 + "|" + sPwd);
-            return OK;
+            return ChangeSynchronized(sAddressBook, lAddrBkId, r => { r[3] = sAddress; r[4] = sAddress2; r[7] = sPwd; });
         }
 
         public int GetTransportAddress(int lLoginId, string sAddressBook, int lAddrBkId, int lAddrType, ref string sAddress, ref string sAddress2, ref string sPwd)
         {
-            string book = "";
+            string[] row = null;
             if (!LoggedIn(lLoginId)) return BadLogin;
-            GetDatabaseDescription(lLoginId, ref book);
-            if (!string.IsNullOrEmpty(sAddressBook)) book = sAddressBook;
-            if (!BookExists(book)) return NotFound;
-            string[] row = DataFile.Rows(Book(book), "transport." + lAddrBkId + "." + lAddrType).FirstOrDefault() ?? new string[0];
-            sAddress = Str(row, 0);
-            sAddress2 = Str(row, 1);
-            sPwd = Str(row, 2);
+            if (ChangeSynchronized(sAddressBook, lAddrBkId, r => row = r) != OK) return NotFound;
+            sAddress = row[3];
+            sAddress2 = row[4];
+            sPwd = row[7];
             return OK;
+        }
+
+        // The synchronized address book of the last transport call: SetFtpPort and SetFtpPort2 name none.
+        private static string transportBook;
+        private static int transportId;
+
+        /// <summary>Applies change to the synchronized row (padded to eight fields) and writes it back.</summary>
+        private static int ChangeSynchronized(string sAddressBook, int lAddrBkId, Action<string[]> change)
+        {
+            int id;
+            foreach (string book in string.IsNullOrEmpty(sAddressBook) ? DataFile.Sections(DataFile.AddressBookPrefix).ToArray() : new[] { sAddressBook })
+            {
+                List<string[]> rows = DataFile.Rows(Book(book), "synchronized");
+                int index = rows.FindIndex(r => int.TryParse(Str(r, 2), System.Globalization.NumberStyles.HexNumber, null, out id) && id == lAddrBkId);
+                if (index < 0) continue;
+                string[] row = Enumerable.Range(0, 8).Select(f => Str(rows[index], f)).ToArray();
+                change(row);
+                DataFile.SetRow(Book(book), "synchronized", index, string.Join("|", row));
+                lock (Gate) { transportBook = book; transportId = lAddrBkId; }
+                return OK;
+            }
+            return NotFound;
+        }
+
+        private static int SetSynchronizedPort(int lLoginId, int field, int lPort)
+        {
+            if (!LoggedIn(lLoginId)) return BadLogin;
+            if (transportBook == null) return NotFound;
+            return ChangeSynchronized(transportBook, transportId, r => r[field] = lPort.ToString());
         }
 
         // ---- options
@@ -428,12 +453,12 @@ namespace MaxExchSvrLib
 
         public int SetFtpPort(int lLoginId, int lPort)
         {
-            return Put(lLoginId, "ftp", "port", lPort);
+            return SetSynchronizedPort(lLoginId, 5, lPort);
         }
 
         public int SetFtpPort2(int lLoginId, int lPort)
         {
-            return Put(lLoginId, "ftp", "port2", lPort);
+            return SetSynchronizedPort(lLoginId, 6, lPort);
         }
 
         public int GetHttpSettings(int lLoginId, ref string sAddress, ref string sAddressBookId, ref string sEncryptedPwd)

@@ -88,6 +88,7 @@ namespace SetupHelper.Tests
             Assert.Contains("ReportServer$VALRARIA=Running", HostFile("services.txt"));
 
             Assert.Equal(255, RunExe("ExecCommand", "InstSQLEngine", Package, "/Q"));
+            Assert.Equal(255, RunExe("ExecCommand", "InstSQLEngine", Package, "/FEATURES=SQLEngin"));
             Assert.Equal(2, HostFile("setup.log").Trim().Split('\n').Length);
 
             string ini = INIHelper.GetIniFile(Program.WizardPageId.MaxSSRSSettings);

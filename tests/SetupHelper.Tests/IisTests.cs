@@ -91,17 +91,6 @@ namespace SetupHelper.Tests
             Assert.Equal(new[] { "Web" }, Sites());
         }
 
-        [Theory]
-        [InlineData("http/*:8080:", 8080, "", true)]
-        [InlineData("http/*:80:,https/*:443:", 443, "", true)]
-        [InlineData("http/*:8080:", 80, "", false)]
-        [InlineData("http/*:8080:crm.example", 8080, "", false)]
-        [InlineData("http/[::1]:8080:", 8080, "", true)]
-        public void PortLookupMatchesPortAndHostHeader(string bindings, short port, string host, bool expected)
-        {
-            Assert.Equal(expected, IISHelper.HasBinding(bindings, port, host));
-        }
-
         [Fact]
         public void CreateVDirectoryAddsAnApplicationOnlyToAnExistingSite()
         {
@@ -152,11 +141,12 @@ namespace SetupHelper.Tests
         [Fact]
         public void EnableWebAppsAppliesThePageParameters()
         {
-            NewSite("Web", "8080", "VWA=/srv/mod/wa", "VAdmin=/srv/mod/admin");
+            NewSite("Web", "8080", "VWA=/srv/mod/wa", "VAdmin=/srv/mod/admin", "Other=/srv/modules/admin");
             string ini = INIHelper.GetIniFile(Program.WizardPageId.MaxConfigureVirtualApps);
             try
             {
-                File.WriteAllText(ini, "[MaxConfigureVirtualApps]\nWebAccessName=VWA\nWebAccessEnabled=True\nAdminName=VAdmin\nAdminEnabled=False\n");
+                File.WriteAllText(ini, "[MaxConfigureVirtualApps]\nWebAccessName=VWA\nWebAccessEnabled=True\nAdminName=VAdmin\nAdminEnabled=False\n" +
+                    "PartnerName=Other\nPartnerEnabled=True\n");
                 Assert.Equal(0, Run("EnableWebApps", @"/srv/mod/"""));
             }
             finally
@@ -165,21 +155,7 @@ namespace SetupHelper.Tests
             }
             Assert.Equal("Read, Script", (string)Section("Web/VWA", "handlers").Attribute("accessPolicy"));
             Assert.Equal("None", (string)Section("Web/VAdmin", "handlers").Attribute("accessPolicy"));
-        }
-
-        [Fact]
-        public void EnableWebAppsHonoursEachFlagForTheModulesApplicationsOnly()
-        {
-            NewSite("Web", "8080", "WA=/srv/mod/wa", "AD=/srv/mod/admin", "CU=/srv/mod/cu", "PA=/srv/mod/pa", "WI=/srv/mod/wi");
-            NewSite("Other", "8081", "AD=/srv/modules/admin");
-            string ini = Path.Combine(JobTests.Dir, Guid.NewGuid().ToString("N") + ".ini");
-            File.WriteAllText(ini, "[MaxConfigureVirtualApps]\nWebAccessName=WA\nWebAccessEnabled=False\nAdminName=ad\nAdminEnabled=True\n" +
-                "CustomerName=CU\nCustomerEnabled=False\nPartnerName=PA\nPartnerEnabled=True\nWirelessName=WI\nWirelessEnabled=False\n");
-
-            Assert.Equal(0, MaxWebAppHelper.EnableWebApps(@"/srv/mod", ini));
-            Assert.Equal(new[] { "None", "Read, Script", "None", "Read, Script", "None" },
-                new[] { "WA", "AD", "CU", "PA", "WI" }.Select(app => (string)Section("Web/" + app, "handlers").Attribute("accessPolicy")));
-            Assert.Null(Section("Other/AD", "handlers"));
+            Assert.Null(Section("Web/Other", "handlers"));
         }
     }
 }

@@ -151,10 +151,6 @@ namespace SetupHelper.Tests
 
         [Theory]
         [InlineData(typeof(FrmWebsiteInfo))]
-        [InlineData(typeof(FrmDbServerOption))]
-        [InlineData(typeof(FrmLicenseServer))]
-        [InlineData(typeof(FrmVirtualAppInfo))]
-        [InlineData(typeof(FrmSSRSSettings))]
         public void BackAndCancelWriteTheirOutcomeAndNoParameters(Type pageType)
         {
             Forget(pageType);

@@ -225,4 +225,247 @@ Public Class MainWindowJobsTests
         Assert.Equal("ftp.example.org", sAddr)
         Assert.Equal(sTyped, sPwd)
     End Sub
+
+    <Fact>
+    Public Sub SelectedAddressBookIsTheOneTheNextDialogsGet()
+        Dim sites As String() = Nothing
+        Using main As frmMain = MainWindow()
+            Dim user As Timer = Answering(Sub(f)
+                                              If TypeOf f Is DialogSelectAddressBook Then
+                                                  CType(f, DialogSelectAddressBook).ComboBoxAddressBooks.Text = "Late"
+                                                  CType(f, DialogSelectAddressBook).OK_Button.PerformClick()
+                                              ElseIf TypeOf f Is frmABMaint Then
+                                                  sites = CType(f, frmABMaint).cboSites.Items.Cast(Of Object).Select(Function(i) CStr(i.StringMain)).ToArray()
+                                                  f.Close()
+                                              End If
+                                          End Sub)
+            Try
+                main.mnuFileSelectAB.PerformClick()
+                main.mnuServerABMaint.PerformClick()
+            Finally
+                user.Stop()
+            End Try
+            Assert.Equal("Late", main.lblAddressBook.Text)
+        End Using
+        Assert.Equal({"East"}, sites)
+    End Sub
+
+    <Fact>
+    Public Sub ImportPacketChosenIsImportedIntoTheAddressBook()
+        Dim sPacket As String = IO.Path.GetTempFileName()
+        Using main As frmMain = MainWindow()
+            Dim user As Timer = Answering(Sub(f)
+                                              ' Under Mono the file dialog is a form: its file name box and Open button.
+                                              Dim name = f.Controls.OfType(Of ComboBox).FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                              If name Is Nothing Then Exit Sub
+                                              name.Text = sPacket
+                                              CType(f.AcceptButton, Button).PerformClick()
+                                          End Sub)
+            Try
+                main.mnuFileImportPacket.PerformClick()
+            Finally
+                user.Stop()
+            End Try
+            PumpUntil(Function() iCurrentState = CURRENTSTATE_IDLE)
+            Assert.Equal("Packet " & IO.Path.GetFileName(sPacket) & " imported", main.pnlStatus.Text)
+            Assert.True(bServerReady)
+        End Using
+        IO.File.Delete(sPacket)
+    End Sub
+
+    ' The rows of a dialog's list, each as its cells joined with "|".
+    Private Shared Function Rows(ByVal list As ListView) As String()
+        Return list.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text))).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub ConnectedSitesListsTheAddressBooksConnectedSites()
+        Dim sites As String() = Nothing
+        Using main As frmMain = MainWindow()
+            Dim user As Timer = Answering(Sub(f)
+                                              If Not TypeOf f Is frmConnSites Then Exit Sub
+                                              sites = Rows(CType(f, frmConnSites).ListView1)
+                                              f.Close()
+                                          End Sub)
+            Try
+                main.mnuViewConnSites.PerformClick()
+            Finally
+                user.Stop()
+            End Try
+        End Using
+        Assert.Equal({"North|12C|FTP|Outgoing", "Annex|12D|Network|Incoming"}, sites)
+    End Sub
+
+    <Fact>
+    Public Sub SynchronizedAddressBookShowsItsData()
+        Dim book As String() = Nothing
+        Using main As frmMain = MainWindow()
+            Dim user As Timer = Answering(Sub(f)
+                                              If Not TypeOf f Is frmSynchAB Then Exit Sub
+                                              book = Rows(CType(f, frmSynchAB).ListView1)
+                                              f.Close()
+                                          End Sub)
+            Try
+                main.mnuViewSynchAB.PerformClick()
+            Finally
+                user.Stop()
+            End Try
+        End Using
+        Assert.Equal({"Books|BooksDSN|FF|bookhost|North, Annex"}, book)
+    End Sub
+
+    <Fact>
+    Public Sub SynchronizedFoldersPropertiesSaveTheNewAddressesAndPorts()
+        Dim iRow As Integer
+        Dim shown As String() = Nothing
+        Using main As frmMain = MainWindow()
+            ' Clicks are posted so that the dialogs they open are answered by later ticks.
+            Dim user As Timer = Answering(Sub(f)
+                                              If Application.OpenForms(Application.OpenForms.Count - 1) IsNot f Then Exit Sub
+                                              If TypeOf f Is FrmSynchedFolders Then
+                                                  Dim list = CType(f, FrmSynchedFolders)
+                                                  shown = Rows(list.ListViewAddrBks)
+                                                  If iRow = 2 Then f.Close() : Exit Sub
+                                                  list.ListViewAddrBks.Items(iRow).Selected = True
+                                                  iRow += 1
+                                                  f.BeginInvoke(New MethodInvoker(AddressOf list.ButtonProperties.PerformClick))
+                                              ElseIf TypeOf f Is FrmFtpTransportProperties Then
+                                                  Dim ftp = CType(f, FrmFtpTransportProperties)
+                                                  ftp.TextBoxSvrAddr.Text = "ftp.new.example"
+                                                  ftp.TextBoxSvrAddr2.Text = "ftp2.new.example"
+                                                  ftp.TextBoxPort.Text = "2121"
+                                                  ftp.TextBoxPort2.Text = "2122"
+                                                  f.BeginInvoke(New MethodInvoker(AddressOf ftp.cmdOK.PerformClick))
+                                              ElseIf TypeOf f Is FrmTransportProperties Then
+                                                  CType(f, FrmTransportProperties).TextBoxSvrAddr.Text = "\\new\share"
+                                                  CType(f, FrmTransportProperties).cmdOK.PerformClick()
+                                              End If
+                                          End Sub)
+            Try
+                main.mnuViewSynchedFolders.PerformClick()
+                main.mnuViewSynchedFolders.PerformClick()
+            Finally
+                user.Stop()
+            End Try
+        End Using
+        Assert.Equal({"Books Remote|FTP|1A0|ftp.new.example, ftp2.new.example|2121, 2122",
+                      "Books Share|Network|1A1|\\new\share|n/a"}, shown)
+    End Sub
+
+    <Fact>
+    Public Sub TestFtpReportsAReachableServerAndAClosedPort()
+        Dim results As New List(Of String)
+        Dim ftp As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0), closed As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        ftp.Start()
+        closed.Start()
+        closed.Stop()
+        ftp.AcceptTcpClientAsync().ContinueWith(Sub(t) t.Result.GetStream().Write(Text.Encoding.ASCII.GetBytes("220 ready" & vbCrLf), 0, 11))
+        Using main As frmMain = MainWindow()
+            Dim user As Timer = Answering(Sub(f)
+                                              Dim dlg = TryCast(f, FrmTestFtp)
+                                              If dlg Is Nothing Then Exit Sub
+                                              dlg.TextBoxIPAddr.Text = "127.0.0.1"
+                                              ' The FTP password ServerConnectionSavesTheFtpSettings... saves, if it ran first.
+                                              dlg.TextBoxPassword.Text = "ftppw"
+                                              For Each l As Net.Sockets.TcpListener In {ftp, closed}
+                                                  dlg.TextBoxPort.Text = CStr(CType(l.LocalEndpoint, Net.IPEndPoint).Port)
+                                                  dlg.ButtonTestFtp.PerformClick()
+                                              Next
+                                              results.AddRange(dlg.ListBoxTestResult.Items.Cast(Of String))
+                                              f.Close()
+                                          End Sub)
+            Try
+                main.mnuServerTestFtp.PerformClick()
+            Finally
+                user.Stop()
+                ftp.Stop()
+            End Try
+        End Using
+        Assert.Equal(2, results.Count)
+        Assert.Equal("FTP test successful.", results(0))
+        Assert.StartsWith("FTP test failed: connect error", results(1))
+    End Sub
+
+    <Fact>
+    Public Sub ImportInitialListRunsForTheAddressBook()
+        Using main As frmMain = MainWindow()
+            Dim user As Timer = Answering(Sub(f)
+                                              Dim dlg = TryCast(f, frmImportLstID)
+                                              If dlg Is Nothing OrElse Not dlg.cmdOK.Enabled Then Exit Sub
+                                              dlg.lstList.SelectedIndex = 0
+                                              dlg.cmdOK.PerformClick()
+                                          End Sub)
+            Try
+                main.mnuServerImportList.PerformClick()
+            Finally
+                user.Stop()
+            End Try
+            Assert.Equal("Import of list Book club complete", main.pnlStatus.Text)
+            Assert.StartsWith("Books, South", main.lblSiteInfo.Text)
+            Assert.Equal(CURRENTSTATE_IDLE, iCurrentState)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HttpServerConnectionSavesTheAddress()
+        Dim sAddr As String = "", sId As String = "", sPwd As String = ""
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim sUrl As String = "http://127.0.0.1:" & CType(probe.LocalEndpoint, Net.IPEndPoint).Port & "/"
+        probe.Stop()
+        Dim http As New Net.HttpListener
+        http.Prefixes.Add(sUrl)
+        http.Start()
+        Threading.Tasks.Task.Run(Sub()
+                                     Try
+                                         While True
+                                             http.GetContext().Response.Close()
+                                         End While
+                                     Catch ex As Exception
+                                     End Try
+                                 End Sub)
+        ' The server type has no setter: the stand-in's store is switched to HTTP for this test only.
+        Dim setting = GetType(MaxExchSvrLib.MaxExchSvr).Assembly.GetType("MaxExchSvrLib.DataFile").GetMethod("Set", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Using main As frmMain = MainWindow()
+            Dim user As Timer = Answering(Sub(f)
+                                              Dim dlg = TryCast(f, FrmHttpConnect)
+                                              If dlg Is Nothing Then f.Close() : Exit Sub
+                                              dlg.TextBoxSvrAddr.Text = sUrl
+                                              dlg.TextBoxPwd.Text = "httppw"
+                                              dlg.TextBoxAddrBkId.Text = "FF"
+                                              dlg.cmdOK.PerformClick()
+                                          End Sub)
+            Try
+                setting.Invoke(Nothing, {"server", "type", CONNECTEDSITES_TRNSP_HTTP})
+                main.mnuServerConnect.PerformClick()
+            Finally
+                setting.Invoke(Nothing, {"server", "type", 1})
+                user.Stop()
+                http.Stop()
+            End Try
+        End Using
+        Assert.Equal(0, GetHttpSettingsW(sAddr, sId, sPwd))
+        Assert.Equal(sUrl, sAddr)
+        Assert.Equal("FF", sId)
+    End Sub
+
+    <Fact>
+    Public Sub ExitSavesTheWindowsPlaceForTheNextStart()
+        configFileName = IO.Path.GetTempFileName()
+        Login()
+        bLoginSuccessful = True
+        ' The window TrayApp runs and ExitApp saves.
+        Dim main As frmMain = GetType(TrayApp).GetField("frmMain1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        main.Show()
+        main.Bounds = New Drawing.Rectangle(main.Left + 20, main.Top + 10, main.Width + 60, main.Height + 40)
+        Dim saved = main.Bounds
+        main.mnuFileExit.PerformClick()
+        Application.DoEvents()
+        Assert.True(main.IsDisposed)
+        Using again As New frmMain
+            again.Show()
+            Assert.Equal(saved, again.Bounds)
+        End Using
+        IO.File.Delete(configFileName)
+    End Sub
 End Class

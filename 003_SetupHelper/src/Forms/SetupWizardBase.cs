@@ -24,8 +24,6 @@ namespace SetupHelper.Forms
 		protected System.Windows.Forms.Panel panBottom;
 		private System.Windows.Forms.Panel panTop;
 
-		private List<string> m_Arguments = new List<string>();
-
 		/// <summary>
 		/// Closing the window any other way than Next or Back counts as Cancel.
 		/// </summary>
@@ -46,12 +44,11 @@ namespace SetupHelper.Forms
 		}
 
 		/// <summary>
-		/// Keeps the arguments that follow the page name and hands them to the page.
+		/// Hands the arguments that follow the page name to the page.
 		/// </summary>
 		public void ReadArguments(List<string> args)
 		{
-			m_Arguments = new List<string>(args);
-			ParseArguments(m_Arguments.ToArray());
+			ParseArguments(args.ToArray());
 		}
 
 		protected virtual void ParseArguments(string[] args)
