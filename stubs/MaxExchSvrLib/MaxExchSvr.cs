@@ -255,9 +255,11 @@ namespace MaxExchSvrLib
 
         public int GetTransportAddress(int lLoginId, string sAddressBook, int lAddrBkId, int lAddrType, ref string sAddress, ref string sAddress2, ref string sPwd)
         {
-            string[] row = null;
+            string book;
+            int index;
+            string[] row;
             if (!LoggedIn(lLoginId)) return BadLogin;
-            if (ChangeSynchronized(sAddressBook, lAddrBkId, r => row = r) != OK) return NotFound;
+            if (!FindSynchronized(sAddressBook, lAddrBkId, out book, out index, out row)) return NotFound;
             sAddress = row[3];
             sAddress2 = row[4];
             sPwd = row[7];
@@ -268,29 +270,50 @@ namespace MaxExchSvrLib
         private static string transportBook;
         private static int transportId;
 
-        /// <summary>Applies change to the synchronized row (padded to eight fields) and writes it back.</summary>
-        private static int ChangeSynchronized(string sAddressBook, int lAddrBkId, Action<string[]> change)
+        /// <summary>
+        /// Finds the synchronized row (padded to eight fields) and makes it the one SetFtpPort and
+        /// SetFtpPort2 change.
+        /// </summary>
+        private static bool FindSynchronized(string sAddressBook, int lAddrBkId, out string book, out int index, out string[] row)
         {
             int id;
-            foreach (string book in string.IsNullOrEmpty(sAddressBook) ? DataFile.Sections(DataFile.AddressBookPrefix).ToArray() : new[] { sAddressBook })
+            foreach (string name in string.IsNullOrEmpty(sAddressBook) ? DataFile.Sections(DataFile.AddressBookPrefix).ToArray() : new[] { sAddressBook })
             {
-                List<string[]> rows = DataFile.Rows(Book(book), "synchronized");
-                int index = rows.FindIndex(r => int.TryParse(Str(r, 2), System.Globalization.NumberStyles.HexNumber, null, out id) && id == lAddrBkId);
-                if (index < 0) continue;
-                string[] row = Enumerable.Range(0, 8).Select(f => Str(rows[index], f)).ToArray();
-                change(row);
-                DataFile.SetRow(Book(book), "synchronized", index, string.Join("|", row));
+                List<string[]> rows = DataFile.Rows(Book(name), "synchronized");
+                int found = rows.FindIndex(r => int.TryParse(Str(r, 2), System.Globalization.NumberStyles.HexNumber, null, out id) && id == lAddrBkId);
+                if (found < 0) continue;
+                book = name;
+                index = found;
+                row = Enumerable.Range(0, 8).Select(f => Str(rows[found], f)).ToArray();
                 lock (Gate) { transportBook = book; transportId = lAddrBkId; }
-                return OK;
+                return true;
             }
-            return NotFound;
+            book = null;
+            index = -1;
+            row = null;
+            return false;
+        }
+
+        /// <summary>Applies change to the synchronized row and writes it back.</summary>
+        private static int ChangeSynchronized(string sAddressBook, int lAddrBkId, Action<string[]> change)
+        {
+            string book;
+            int index;
+            string[] row;
+            if (!FindSynchronized(sAddressBook, lAddrBkId, out book, out index, out row)) return NotFound;
+            change(row);
+            DataFile.SetRow(Book(book), "synchronized", index, string.Join("|", row));
+            return OK;
         }
 
         private static int SetSynchronizedPort(int lLoginId, int field, int lPort)
         {
+            string book;
+            int id;
             if (!LoggedIn(lLoginId)) return BadLogin;
-            if (transportBook == null) return NotFound;
-            return ChangeSynchronized(transportBook, transportId, r => r[field] = lPort.ToString());
+            lock (Gate) { book = transportBook; id = transportId; }
+            if (book == null) return NotFound;
+            return ChangeSynchronized(book, id, r => r[field] = lPort.ToString());
         }
 
         // ---- options
