@@ -278,40 +278,35 @@ Public Class MainWindowJobsTests
         Return list.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text))).ToArray()
     End Function
 
-    <Fact>
-    Public Sub ConnectedSitesListsTheAddressBooksConnectedSites()
-        Dim sites As String() = Nothing
+    ' The rows of the list shown by the dialog T that a main window menu opens.
+    Private Shared Function RowsShown(Of T As Form)(ByVal menu As Func(Of frmMain, MenuItem), ByVal list As Func(Of T, ListView)) As String()
+        Dim shown As String() = Nothing
         Using main As frmMain = MainWindow()
             Dim user As Timer = Answering(Sub(f)
-                                              If Not TypeOf f Is frmConnSites Then Exit Sub
-                                              sites = Rows(CType(f, frmConnSites).ListView1)
+                                              Dim dlg As T = TryCast(f, T)
+                                              If dlg Is Nothing Then Exit Sub
+                                              shown = Rows(list(dlg))
                                               f.Close()
                                           End Sub)
             Try
-                main.mnuViewConnSites.PerformClick()
+                menu(main).PerformClick()
             Finally
                 user.Stop()
             End Try
         End Using
-        Assert.Equal({"North|12C|FTP|Outgoing", "Annex|12D|Network|Incoming"}, sites)
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub ConnectedSitesListsTheAddressBooksConnectedSites()
+        Assert.Equal({"North|12C|FTP|Outgoing", "Annex|12D|Network|Incoming"},
+                     RowsShown(Of frmConnSites)(Function(m) m.mnuViewConnSites, Function(f) f.ListView1))
     End Sub
 
     <Fact>
     Public Sub SynchronizedAddressBookShowsItsData()
-        Dim book As String() = Nothing
-        Using main As frmMain = MainWindow()
-            Dim user As Timer = Answering(Sub(f)
-                                              If Not TypeOf f Is frmSynchAB Then Exit Sub
-                                              book = Rows(CType(f, frmSynchAB).ListView1)
-                                              f.Close()
-                                          End Sub)
-            Try
-                main.mnuViewSynchAB.PerformClick()
-            Finally
-                user.Stop()
-            End Try
-        End Using
-        Assert.Equal({"Books|BooksDSN|FF|bookhost|North, Annex"}, book)
+        Assert.Equal({"Books|BooksDSN|FF|bookhost|North, Annex"},
+                     RowsShown(Of frmSynchAB)(Function(m) m.mnuViewSynchAB, Function(f) f.ListView1))
     End Sub
 
     <Fact>
