@@ -39,7 +39,7 @@ namespace SetupHelper
         public static string ConnectionString
         {
             // The connection uses Windows integrated security against the local named instance,
-            // for example "server=HOST\MAXIMIZER".
+            // for example "server=HOST\VALRARIA".
             get { return string.Format(Fmt_ConnectionString, Environment.MachineName, SqlInstanceName); }
         }
 
@@ -364,7 +364,7 @@ namespace SetupHelper
 
                 // database creation script
                 databaseInfo = serverClass.GetMethodParameters("GenerateDatabaseCreationScript");
-                // The database name is "ReportServer$MAXIMIZER". SetDatabaseConnection and
+                // The database name is "ReportServer$VALRARIA". SetDatabaseConnection and
                 // GrantDatabaseAccessRights must use the same name.
                 databaseInfo["Databasename"] = ReportServerDatabaseName;
 
