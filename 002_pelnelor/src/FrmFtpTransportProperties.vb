@@ -36,11 +36,8 @@ Partial Public Class FrmFtpTransportProperties
         Dim Val As Integer
         Dim bInvalidFtpPort As Boolean = False
 
-        ' Starts as OK and is lowered to Cancel by any failed save below, so the restart notice
-        ' further down appears only when every save succeeded.
-        Me.DialogResult = System.Windows.Forms.DialogResult.OK
-
-        If TextBoxSvrAddr.Text.Length > 0 And TextBoxPort.Text.Length = 0 Then
+        ' A port is checked as a whole number, since a pasted text bypasses the KeyPress filter.
+        If TextBoxSvrAddr.Text.Length > 0 And Not Integer.TryParse(TextBoxPort.Text, Val) Then
             MsgBox("Primary FTP port cannot be empty.", MsgBoxStyle.Exclamation, "MaxExchange")
             TextBoxPort.Focus()
             Exit Sub
@@ -52,7 +49,7 @@ Partial Public Class FrmFtpTransportProperties
             Exit Sub
         End If
 
-        If TextBoxSvrAddr2.Text.Length > 0 And TextBoxPort2.Text.Length = 0 Then
+        If TextBoxSvrAddr2.Text.Length > 0 And Not Integer.TryParse(TextBoxPort2.Text, Val) Then
             MsgBox("Secondary FTP port cannot be empty.", MsgBoxStyle.Exclamation, "MaxExchange")
             TextBoxPort2.Focus()
             Exit Sub
@@ -70,6 +67,10 @@ Partial Public Class FrmFtpTransportProperties
             TextBoxSvrAddr.Focus()
             Exit Sub
         End If
+
+        ' Starts as OK only once the fields are accepted, and is lowered to Cancel by any failed
+        ' save below, so the restart notice further down appears only when every save succeeded.
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
         ' The ID is shown in hex, so "1A" parses to 26. An empty box throws.
         AddrBkId = Integer.Parse(TextBoxAddrBkId.Text, System.Globalization.NumberStyles.HexNumber)
@@ -90,7 +91,7 @@ Partial Public Class FrmFtpTransportProperties
             End If
             ' Both addresses and the password are written in one call, even when only one of them
             ' changed.
-            lRet = SetTransportAddressW("", AddrBkId, FTP_ADDR, TextBoxSvrAddr.Text, TextBoxSvrAddr2.Text, sEncryptedPwd)
+            lRet = SetTransportAddressW(sAddressBook, AddrBkId, FTP_ADDR, TextBoxSvrAddr.Text, TextBoxSvrAddr2.Text, sEncryptedPwd)
             If lRet <> 0 Then
                 MsgBox("Failed to save transport address", MsgBoxStyle.Exclamation, sMainFormTitle)
                 Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -98,8 +99,8 @@ Partial Public Class FrmFtpTransportProperties
 
         End If
 
-        ' A port cleared to empty is never saved. Digits only are typed and the box holds at most
-        ' five characters, so a typed value stays within 0 to 99999.
+        ' A port cleared to empty is never saved. A port with an address is a whole number (checked
+        ' above) and the box holds at most five characters, so it stays within 0 to 99999.
         If sOldFtpPort <> TextBoxPort.Text And TextBoxPort.Text.Length > 0 Then
             Val = Integer.Parse(TextBoxPort.Text)
             lRet = SetFtpPortW(Val)

@@ -119,9 +119,11 @@ Public Class FrmSynchedFolders
                 frm.TextBoxTransType.Text = lvItem.SubItems(TRANSPORT_TYPE).Text
                 frm.TextBoxAddrBkId.Text = lvItem.SubItems(ADDR_BK_ID).Text
                 frm.TextBoxSvrAddr.Text = lvItem.SubItems(SVR_ADDRESS).Text
+                frm.sAddressBook = m_sAddressBook
                 If frm.ShowDialog(Me) = DialogResult.OK Then
                     lvItem.SubItems(SVR_ADDRESS).Text = frm.TextBoxSvrAddr.Text
                 End If
+                frm.Dispose()
             Else
                 Dim frmFtp As New FrmFtpTransportProperties
                 frmFtp.TextBoxAddrBk.Text = lvItem.SubItems(ADDR_BK).Text
@@ -164,6 +166,7 @@ Public Class FrmSynchedFolders
                         lvItem.SubItems(SVR_PORT).Text = frmFtp.TextBoxPort.Text
                     End If
                 End If
+                frmFtp.Dispose()
             End If
         End If
     End Sub

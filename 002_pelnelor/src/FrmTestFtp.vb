@@ -77,7 +77,7 @@ Public Class FrmTestFtp
             Return
         End If
 
-        If TextBoxPort.Text = "" Then
+        If Not Integer.TryParse(TextBoxPort.Text, lPort) Then
             MsgBox("Please enter a port number", MsgBoxStyle.Exclamation, sMainFormTitle)
             TextBoxPort.Focus()
             Return
@@ -107,8 +107,8 @@ Public Class FrmTestFtp
         ' state to show during the call.
         Refresh()
 
-        ' KeyPress lets only digits and backspace be typed and MaxLength is 5, so typed input
-        ' parses to at most 99999.
+        ' The port was checked above as a whole number (a pasted text bypasses KeyPress), and
+        ' MaxLength is 5, so it is at most 99999.
         lPort = Integer.Parse(TextBoxPort.Text)
 
 

@@ -158,7 +158,7 @@ Partial Public Class FrmTransportProperties
         End If
 
         ' A non-zero return means the save failed.
-        If SetTransportAddressW("", nNetAddrBookId, nTransType, TextBoxSvrAddr.Text, "", sEncryptedPwd) <> 0 Then
+        If SetTransportAddressW(Me.sAddressBook, nNetAddrBookId, nTransType, TextBoxSvrAddr.Text, "", sEncryptedPwd) <> 0 Then
             MsgBox("Failed to save transport address", MsgBoxStyle.Exclamation, sMainFormTitle)
         Else
             ' The dialog closes only on a successful save. cmdOK has no DialogResult, so any

@@ -256,7 +256,7 @@ Module Module1
     ''' file is opened and closed for each message, so nothing stays locked between writes.
     ''' </summary>
     Sub PrintToLog(ByRef sMsg As String, ByVal bDebug As Boolean)
-        Dim fileStrm As System.IO.FileStream
+        Dim fileStrm As System.IO.FileStream = Nothing
         Dim errLogWrite As System.IO.StreamWriter
         Dim sFile As String
 
@@ -290,6 +290,8 @@ Module Module1
             ' logging is what failed. When many calls fail in a row, this can raise one box per
             ' message.
             MsgBox(sErrPrintToLog & ": " & ex.Message, , sMainFormTitle)
+        Finally
+            If fileStrm IsNot Nothing Then fileStrm.Close()
         End Try
 
     End Sub

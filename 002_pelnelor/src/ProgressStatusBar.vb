@@ -37,7 +37,7 @@ Public Class ProgressStatusBar : Inherits StatusBar
                 rect.Height = 0.8 * e.Bounds.Height
                 rect.Width = progress - 0.2 * e.Bounds.Height
                 Dim sb As New SolidBrush(panel.ForeColor)
-                e.Graphics.FillRegion(sb, New Region(rect))
+                e.Graphics.FillRectangle(sb, rect)
                 sb.Dispose()
             Else
                 MyBase.OnDrawItem(e)

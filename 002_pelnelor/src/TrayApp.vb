@@ -52,6 +52,12 @@ Public Module TrayApp
                 ' waiter blocks until another launch signals and at most one signal is held.
                 Dim bCreatedNew As Boolean
                 semaphoreShowWindow = New Semaphore(0, 1, "Contoso Exchange Server Manager ShowWindow", bCreatedNew)
+                ' Another copy created it since the check above: it is signalled, and this copy quits.
+                If Not bCreatedNew Then
+                    semaphoreShowWindow.Release()
+                    Application.Exit()
+                    Exit Sub
+                End If
                 threadShowWindow = New Thread(New ThreadStart(AddressOf ShowWindowThread))
                 threadShowWindow.Start()
                 Thread.Sleep(0)
@@ -138,8 +144,7 @@ Public Module TrayApp
         AppIcon.Visible = False
         If bCursorIsAppStart Then
             Dim iSetCursorResult As Integer
-            ' Win98 gets the arrow handle back, and other systems are passed the AppStarting
-            ' handle again.
+            ' Every system gets the arrow handle back.
             If iOSType = OSType.Win98 Then
                 iSetCursorResult = _
                     SetSystemCursor( _
@@ -147,7 +152,7 @@ Public Module TrayApp
             Else
                 iSetCursorResult = _
                     SetSystemCursor( _
-                        Cursors.AppStarting.Handle.ToInt32(), 32512)
+                        Cursors.Arrow.Handle.ToInt32(), 32512)
             End If
             ' The flag is cleared only on success, so a failed restore is tried again on the
             ' next exit path.
@@ -181,7 +186,7 @@ Public Module TrayApp
             Else
                 iSetCursorResult = _
                     SetSystemCursor( _
-                        Cursors.AppStarting.Handle.ToInt32(), 32512)
+                        Cursors.Arrow.Handle.ToInt32(), 32512)
             End If
             If iSetCursorResult = 1 Then
                 bCursorIsAppStart = False
@@ -216,9 +221,10 @@ Public Module TrayApp
 
     ''' <summary>
     ''' MouseDown runs before the context menu opens, so the enabled states match the current
-    ''' state. The open item is disabled while running and is never re-enabled here.
+    ''' state. The open item is disabled only while running.
     ''' </summary>
     Private Sub CheckExit(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles AppIcon.MouseDown
+        mnuOpenMEServer.Enabled = True
         If (iCurrentState = States.AllOffline) Or (iCurrentState = States.TestState) Or (iCurrentState = States.CompletelyOff) Then
             mnuExitApp.Enabled = True
         ElseIf iCurrentState = States.MEServerStarting Then

@@ -169,7 +169,7 @@ Public Class frmEmailPref
                 Exit Sub
             End If
             ' The accepted range is 0 to 32000 KB inclusive.
-            If txtMaxSize.Text < 0 Or Val(txtMaxSize.Text) > 32000 Then
+            If Not IsNumeric(txtMaxSize.Text) OrElse txtMaxSize.Text < 0 Or Val(txtMaxSize.Text) > 32000 Then
                 MsgBox("Maximum size must be between 0 and 32000 KB", MsgBoxStyle.Critical, sMainFormTitle)
                 txtMaxSize.Focus()
                 Exit Sub

@@ -84,6 +84,8 @@ Public Class frmImportLstID
     End Sub
 
     Private Sub DoImportListInitial()
+        ' With no list chosen there is nothing to import, and the dialog stays as it is.
+        If Me.lstList.SelectedItem Is Nothing Then Exit Sub
         iRet = 123321
         iCurrentStateSource = 6
         If bDebugLog Then DebugTestPrint(Now & ":  iCurrentStateSource just set to " & _

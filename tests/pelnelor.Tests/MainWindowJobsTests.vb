@@ -100,9 +100,11 @@ Public Class MainWindowJobsTests
             Using f As New frmEmailPref
                 f.Show()
                 Assert.Equal("1024", f.txtMaxSize.Text)
-                f.txtMaxSize.Text = "32001"
-                f.cmdOK.PerformClick()
-                Assert.True(f.Visible)
+                For Each sSize As String In {"32001", "abc"}
+                    f.txtMaxSize.Text = sSize
+                    f.cmdOK.PerformClick()
+                    Assert.True(f.Visible)
+                Next
                 Assert.Equal(0, GetEmailOptsW(iSize, bWarn, b7Bit))
                 Assert.Equal(1024, iSize)
                 f.txtMaxSize.Text = "32000"
@@ -312,6 +314,7 @@ Public Class MainWindowJobsTests
     <Fact>
     Public Sub SynchronizedFoldersPropertiesSaveTheNewAddressesAndPorts()
         Dim iRow As Integer
+        Dim bPortLeftEmpty As Boolean
         Dim shown As String() = Nothing
         Using main As frmMain = MainWindow()
             ' Clicks are posted so that the dialogs they open are answered by later ticks.
@@ -328,7 +331,9 @@ Public Class MainWindowJobsTests
                                                   Dim ftp = CType(f, FrmFtpTransportProperties)
                                                   ftp.TextBoxSvrAddr.Text = "ftp.new.example"
                                                   ftp.TextBoxSvrAddr2.Text = "ftp2.new.example"
-                                                  ftp.TextBoxPort.Text = "2121"
+                                                  ' The first OK, with an empty port, is refused and leaves the dialog open.
+                                                  ftp.TextBoxPort.Text = If(bPortLeftEmpty, "2121", "")
+                                                  bPortLeftEmpty = True
                                                   ftp.TextBoxPort2.Text = "2122"
                                                   f.BeginInvoke(New MethodInvoker(AddressOf ftp.cmdOK.PerformClick))
                                               ElseIf TypeOf f Is FrmTransportProperties Then
@@ -379,6 +384,17 @@ Public Class MainWindowJobsTests
         Assert.Equal(2, results.Count)
         Assert.Equal("FTP test successful.", results(0))
         Assert.StartsWith("FTP test failed: connect error", results(1))
+        ' A pasted port that is no number is refused before the test starts, and the dialog stays usable.
+        Dim closer As Timer = Answering(Sub(box) box.Close())
+        Using dlg As New FrmTestFtp With {.Visible = True}
+            dlg.TextBoxIPAddr.Text = "127.0.0.1"
+            dlg.TextBoxPassword.Text = "ftppw"
+            dlg.TextBoxPort.Text = "21x"
+            dlg.ButtonTestFtp.PerformClick()
+            closer.Stop()
+            Assert.True(dlg.cmdCancel.Enabled)
+            Assert.Empty(dlg.ListBoxTestResult.Items)
+        End Using
     End Sub
 
     <Fact>
@@ -387,6 +403,8 @@ Public Class MainWindowJobsTests
             Dim user As Timer = Answering(Sub(f)
                                               Dim dlg = TryCast(f, frmImportLstID)
                                               If dlg Is Nothing OrElse Not dlg.cmdOK.Enabled Then Exit Sub
+                                              ' OK with no list chosen does nothing.
+                                              dlg.cmdOK.PerformClick()
                                               dlg.lstList.SelectedIndex = 0
                                               dlg.cmdOK.PerformClick()
                                           End Sub)
