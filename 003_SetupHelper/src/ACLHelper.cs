@@ -154,12 +154,12 @@ namespace SetupHelper
                 if (securityDescriptor != null)
                 {
                     IADsAccessControlList dacl = (IADsAccessControlList) securityDescriptor.DiscretionaryAcl;
-                    // Only the first access-allowed ACE whose trustee contains userName as a
-                    // substring is removed. Deny ACEs are kept.
+                    // Only the first access-allowed ACE whose trustee is userName, with or without
+                    // its domain ("DOMAIN\userName"), is removed. Deny ACEs are kept.
                     foreach (IADsAccessControlEntry acl in dacl)
                     {
                         // If an ACE already exists for the specified user, remove it first 
-                        if ((acl.Trustee.IndexOf(userName) != -1) && (acl.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
+                        if ((acl.Trustee == userName || acl.Trustee.EndsWith("\\" + userName)) && (acl.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
                         {
                             dacl.RemoveAce(acl);
                             // Stops enumerating right after the list is changed. Any further
@@ -226,12 +226,12 @@ namespace SetupHelper
                 if (securityDescriptor != null)
                 {
                     IADsAccessControlList dacl = (IADsAccessControlList) securityDescriptor.DiscretionaryAcl;
-                    // Same rule as for files: only the first substring-matching allowed ACE is
-                    // removed, and the loop ends after the change.
+                    // Same rule as for files: only the first matching allowed ACE is removed, and
+                    // the loop ends after the change.
                     foreach (IADsAccessControlEntry acl in dacl)
                     {
                         // If an ACE already exists for the specified user, remove it first 
-                        if ((acl.Trustee.IndexOf(userName) != -1) && (acl.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
+                        if ((acl.Trustee == userName || acl.Trustee.EndsWith("\\" + userName)) && (acl.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
                         {
                             dacl.RemoveAce(acl);
                             break;
@@ -296,12 +296,12 @@ namespace SetupHelper
                 if (securityDescriptor != null)
                 {
                     IADsAccessControlList dacl = (IADsAccessControlList) securityDescriptor.DiscretionaryAcl;
-                    // Only the first allowed ACE whose trustee contains userName is removed before
-                    // the new one is added.
+                    // Only the first allowed ACE whose trustee is userName (or DOMAIN\userName) is
+                    // removed before the new one is added.
                     foreach (IADsAccessControlEntry acl in dacl)
                     {
                         // If an ACE already exists for the specified user, remove it first 
-                        if ((acl.Trustee.IndexOf(userName) != -1) && (acl.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
+                        if ((acl.Trustee == userName || acl.Trustee.EndsWith("\\" + userName)) && (acl.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
                         {
                             dacl.RemoveAce(acl);
                             break;

@@ -103,6 +103,7 @@ namespace SetupHelper
                     // Must be written as REG_MULTI_SZ. Writing it as another type would drop the
                     // pairs from boot processing.
                     key.SetValue("PendingFileRenameOperations", pendingFileRenameOps.ToArray(), RegistryValueKind.MultiString);
+                    key.Close();
                 }
                 // 1 means the copy is only scheduled. It is also returned when the key could not
                 // be opened and nothing was queued.

@@ -39,7 +39,7 @@ namespace SetupHelper
         /// <summary>
         /// Deletes the first site bound to this port with this host header.
         /// </summary>
-        internal static int DeleteWebsite(string appCmd, short port, string hostHeader)
+        internal static int DeleteWebsite(string appCmd, int port, string hostHeader)
         {
             XmlElement site = FindSite(appCmd, s => HasBinding(s.GetAttribute("bindings"), port, hostHeader));
 
@@ -49,7 +49,7 @@ namespace SetupHelper
         /// <summary>
         /// Whether a site's bindings ("http/*:80:,https/*:443:") hold one on this port and host header.
         /// </summary>
-        internal static bool HasBinding(string bindings, short port, string hostHeader)
+        internal static bool HasBinding(string bindings, int port, string hostHeader)
         {
             foreach (string binding in bindings.Split(','))
             {

@@ -265,10 +265,9 @@ namespace SetupHelper
                     {
                         if (args.Length > 2)
                         {
-                            // Convert.ToInt16 throws on non-numeric text or values outside
-                            // -32768..32767, so an unusual port such as 40000 ends the process
+                            // Convert.ToInt32 throws on non-numeric text, which ends the process
                             // with an unhandled exception rather than a result code.
-                            Int16 portNumber = Convert.ToInt16(args[2]);
+                            Int32 portNumber = Convert.ToInt32(args[2]);
 
                             result = IISHelper.DeleteWebsite(null, portNumber, "");
                         }

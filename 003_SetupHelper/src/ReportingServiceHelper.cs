@@ -304,9 +304,10 @@ namespace SetupHelper
             // A null or empty script counts as success, and nothing is executed.
             if (!string.IsNullOrEmpty(sqlScript))
             {
+                SqlConnection sqlCon = null;
                 try
                 {
-                    SqlConnection sqlCon = new SqlConnection(ConnectionString);
+                    sqlCon = new SqlConnection(ConnectionString);
                     sqlCon.Open();
 
                     // Connecting to database
@@ -324,6 +325,11 @@ namespace SetupHelper
                 {
                     Log.LogEntry(ex);
                     result = false;
+                }
+                finally
+                {
+                    if (sqlCon != null)
+                        sqlCon.Close();
                 }
             }
             return result;
@@ -624,6 +630,8 @@ namespace SetupHelper
                 string serverFolderPath = string.Format("{0}ReportServer\\cfg.backup_{1}\\", path, szSetupVer);
                 if (!Directory.Exists(serverFolderPath))
                     Directory.CreateDirectory(serverFolderPath);
+                // A backup already there is kept: on a repeated install of the same version the
+                // files are already edited, and the backup holds the originals.
 
                 // Editing Report Manager Web.config
                 try
@@ -672,7 +680,8 @@ namespace SetupHelper
                     maxAuthSvrElement.SetAttribute("value", maxAuthServerUrl);
 
                     // backup the original file into .backup_Ver folder
-                    File.Copy(webConfigPath, string.Format("{0}web.config", folderPath), true);
+                    if (!File.Exists(string.Format("{0}web.config", folderPath)))
+                        File.Copy(webConfigPath, string.Format("{0}web.config", folderPath), true);
                     webDoc.Save(webConfigPath);
 
                     Log.LogEntry(string.Format("{0} file has been configured.", webConfigPath), EventLogEntryType.Information);
@@ -694,7 +703,8 @@ namespace SetupHelper
                     codeGroupElement.SetAttribute("PermissionSetName", "FullTrust");
 
                     // backup the original file into .backup_Ver folder
-                    File.Copy(mangerPolicyPath, string.Format("{0}rsmgrpolicy.config", folderPath), true);
+                    if (!File.Exists(string.Format("{0}rsmgrpolicy.config", folderPath)))
+                        File.Copy(mangerPolicyPath, string.Format("{0}rsmgrpolicy.config", folderPath), true);
                     mangerPolicyDoc.Save(mangerPolicyPath);
 
                     Log.LogEntry(string.Format("{0} file has been configured.", mangerPolicyPath), EventLogEntryType.Information);
@@ -842,9 +852,7 @@ namespace SetupHelper
                         maximizerAuthenticationElement.AppendChild(maxAuthorElement);
                     }
                     maxAuthorElement.InnerText = maxAuthServerUrl;
-                    // The MaintenanceMode lookup runs under authorizationElement. When it finds
-                    // nothing, the new node is appended under maximizerAuthenticationElement.
-                    modeElement = (XmlElement)authorizationElement.SelectSingleNode("MaintenanceMode");
+                    modeElement = (XmlElement)maximizerAuthenticationElement.SelectSingleNode("MaintenanceMode");
                     if (modeElement == null)
                     {
                         modeElement = rsConfigDoc.CreateElement("MaintenanceMode");
@@ -917,7 +925,8 @@ namespace SetupHelper
                     reportUrlElement.InnerText = reportServerUrl;
 
                     //Backup the original file first
-                    File.Copy(rsreportserverConfigPath, string.Format("{0}rsreportserver.config", serverFolderPath), true);
+                    if (!File.Exists(string.Format("{0}rsreportserver.config", serverFolderPath)))
+                        File.Copy(rsreportserverConfigPath, string.Format("{0}rsreportserver.config", serverFolderPath), true);
                     rsConfigDoc.Save(rsreportserverConfigPath);
                     Log.LogEntry(string.Format("{0} file has been configured.", rsreportserverConfigPath), EventLogEntryType.Information);
                 }
@@ -975,7 +984,8 @@ namespace SetupHelper
                         // It must be the exact location of the extension dll.
                         condtitionElement.SetAttribute("Url", string.Format("{0}ReportServer\\bin\\Maximizer.ReportingServices.Extension.dll", path));
 
-                        File.Copy(rsServerConfigPath, string.Format("{0}rssrvpolicy.config", serverFolderPath), true);
+                        if (!File.Exists(string.Format("{0}rssrvpolicy.config", serverFolderPath)))
+                            File.Copy(rsServerConfigPath, string.Format("{0}rssrvpolicy.config", serverFolderPath), true);
                         rsServerConfigDoc.Save(rsServerConfigPath);
                         Log.LogEntry(string.Format("{0} file has been configured.", rsServerConfigPath), EventLogEntryType.Information);
                     }
@@ -1041,7 +1051,8 @@ namespace SetupHelper
                     // login. Only the first deny element found is changed.
                     denyElement.SetAttribute("users", "?");
 
-                    File.Copy(webConfigFilePath, string.Format("{0}web.config", serverFolderPath), true);
+                    if (!File.Exists(string.Format("{0}web.config", serverFolderPath)))
+                        File.Copy(webConfigFilePath, string.Format("{0}web.config", serverFolderPath), true);
                     webConfigDoc.Save(webConfigFilePath);
                     Log.LogEntry(string.Format("{0} file has been configured.", webConfigFilePath), EventLogEntryType.Information);
                 }

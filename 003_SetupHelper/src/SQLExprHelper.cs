@@ -217,7 +217,8 @@ namespace SetupHelper
                     }
                 }
             }
-            if(!string.IsNullOrEmpty(extractedFile))
+            // A package that extracted nothing left no folder to clean up.
+            if(!string.IsNullOrEmpty(extractedFile) && Directory.Exists(Path.GetDirectoryName(extractedFile)))
             {
                 //clean up the extract files from the temp folder
                 string rootDir = Path.GetDirectoryName(extractedFile);
@@ -420,6 +421,7 @@ namespace SetupHelper
             if (key != null)
             {
                 key.SetValue("Enabled", 1, RegistryValueKind.DWord);
+                key.Close();
             }
 
             List<SQLPara> clp = new List<SQLPara>();
@@ -584,9 +586,9 @@ namespace SetupHelper
             proc.StartInfo.WindowStyle = ProcessWindowStyle.Normal;
             proc.StartInfo.Arguments = args;
             int exitCode = 0;
+            Thread detectThd = new Thread(new ThreadStart(MonitorSecurityDialog));
             try
             {
-                Thread detectThd = new Thread(new ThreadStart(MonitorSecurityDialog));
                 detectThd.Start();
                 proc.Start();
                 // The monitor thread is aborted as soon as the process starts, so it only gets the
@@ -598,6 +600,8 @@ namespace SetupHelper
             }
             catch (Exception ex)
             {
+                // The monitor polls until a window shows: it ends here too when setup did not start.
+                detectThd.Abort();
                 Log.LogEntry(ex);
                 // -1111 tells a launch failure apart from real setup exit codes and from the -1
                 // used by Install.

@@ -74,6 +74,8 @@ namespace SetupHelper.Tests
         [Fact]
         public void InstallSkipsInstalledFeaturesAndTheReportServerPageFindsTheUrls()
         {
+            // A package that extracts no setup: setup cannot start (-1111), and the task ends.
+            Assert.Equal(169, RunExe("ExecCommand", "InstSQLEngine", "/bin/true", "/FEATURES=SQLEngine"));
             Assert.Equal(0, RunExe("ExecCommand", "InstSQLSSMS", Package, "/FEATURES=SSMS"));
             Assert.Equal(0, RunExe("ExecCommand", "InstSQLEngine", Package, "/FEATURES=SQLEngine,RS,SSMS", "/SAPWD=Pw#1", "/PRINTARGSONLY"));
             Assert.Single(HostFile("setup.log").Trim().Split('\n'));
@@ -110,6 +112,8 @@ namespace SetupHelper.Tests
             }
 
             Assert.Equal(255, RunExe("ExecCommand", "InstallReportingService", "NOSUCH", "http://rs", "http://auth"));
+            // Installed twice (a repair): the backups keep the originals.
+            Assert.Equal(0, RunExe("ExecCommand", "InstallReportingService", "VALRARIA", "http://rs/ReportServer", "http://auth/svc", "true", "9"));
             Assert.Equal(0, RunExe("ExecCommand", "InstallReportingService", "VALRARIA", "http://rs/ReportServer", "http://auth/svc", "true", "9"));
             foreach (string f in files)
             {
@@ -125,6 +129,7 @@ namespace SetupHelper.Tests
             Assert.Equal("Custom", doc.SelectSingleNode("/Configuration/Authentication/AuthenticationTypes").InnerXml.Trim('<', '/', '>', ' '));
             Assert.Equal("http://rs/ReportServer", doc.SelectSingleNode("//UI/ReportServerUrl").InnerText);
             Assert.Equal("True", doc.SelectSingleNode("//UI/CustomAuthenticationUI/UseSSL").InnerText);
+            Assert.Equal("True", doc.SelectSingleNode("//Authentication/Extension/Configuration/MaximizerAuthentication/MaintenanceMode").InnerText);
             doc.Load(Path.Combine(rs, "ReportServer/rssrvpolicy.config"));
             XmlNode added = doc.SelectSingleNode("//CodeGroup[IMembershipCondition/@Url='$CodeGen$/*']").NextSibling;
             Assert.Equal("FullTrust", added.Attributes["PermissionSetName"].Value);

@@ -85,6 +85,7 @@ namespace SetupHelper.Forms
         {
           this.cbInst.Items.Add(inst);
         }
+        rk.Close();
       }     
 
       // With no instance found, Next stays disabled.
@@ -206,7 +207,7 @@ namespace SetupHelper.Forms
               WritePageParameter(Para_RsServerURL, wsUrl);
               isInstalled = true;
             }
-            catch { }
+            catch (Exception ex) { Log.LogEntry(ex); }
           }
         }
 
