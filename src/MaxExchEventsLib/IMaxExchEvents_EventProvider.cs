@@ -22,29 +22,11 @@ namespace MaxExchEventsLib
         /// list of sink helpers.
         /// </summary>
         private void Init() {
-            global::System.Runtime.InteropServices.ComTypes.IConnectionPoint tempConnectionPoint = null;
-            global::System.Guid tempGuid = new global::System.Guid(new byte[] {
-                        55, 
-                        155, 
-                        207, 
-                        93, 
-                        65, 
-                        166, 
-                        150, 
-                        79, 
-                        149, 
-                        76, 
-                        234, 
-                        35, 
-                        225, 
-                        43, 
-                        230, 
-                        182});
-            // The lookup uses the interface ID held in tempGuid. If the container does not expose
+            global::System.Guid eventsInterfaceId = typeof(IMaxExchEvents).GUID;
+            // The lookup uses the event interface's ID. If the container does not expose
             // that outgoing interface, the failing HRESULT surfaces as an exception and the fields
             // stay unchanged.
-            this.m_ConnectionPointContainer.FindConnectionPoint(ref tempGuid, out tempConnectionPoint);
-            this.m_ConnectionPoint = ((global::System.Runtime.InteropServices.ComTypes.IConnectionPoint)(tempConnectionPoint));
+            this.m_ConnectionPointContainer.FindConnectionPoint(ref eventsInterfaceId, out this.m_ConnectionPoint);
             // Replacing the list is harmless because Init runs only while m_ConnectionPoint is
             // null, and the list is null at those times too.
             this.m_aEventSinkHelpers = new global::System.Collections.ArrayList();
@@ -64,13 +46,11 @@ namespace MaxExchEventsLib
                 // when the same delegate is added again, so each cookie stands for exactly one
                 // handler.
                 global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = new global::MaxExchEventsLib.IMaxExchEvents_SinkHelper();
-                int tempCookie = 0;
                 // If Advise throws, the helper never reaches the list, so every listed helper
                 // holds a cookie from a successful Advise.
-                this.m_ConnectionPoint.Advise(eventSinkHelper, out tempCookie);
                 // The cookie is kept so that remove can pass it to Unadvise and end this one
                 // connection only.
-                eventSinkHelper.m_dwCookie = tempCookie;
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out eventSinkHelper.m_dwCookie);
                 eventSinkHelper.m_StatusDelegate = eventDelegate;
                 this.m_aEventSinkHelpers.Add(eventSinkHelper);
             } finally {
@@ -88,14 +68,14 @@ namespace MaxExchEventsLib
                     int eventSinkCount = this.m_aEventSinkHelpers.Count;
                     // The count is fixed before the loop. This works only because the loop breaks
                     // right after its single RemoveAt, so it never reads past the shortened list.
-                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex = (eventSinkIndex + 1)) {
+                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex++) {
                         global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = ((global::MaxExchEventsLib.IMaxExchEvents_SinkHelper)(this.m_aEventSinkHelpers[eventSinkIndex]));
                         // Only the first helper holding an equal delegate is removed, so a
                         // delegate added twice needs two removes. Delegate Equals compares target
                         // and method, not instance identity. A delegate that was never added
                         // leaves everything unchanged.
                         if (((eventSinkHelper.m_StatusDelegate != null) 
-                                    && (eventSinkHelper.m_StatusDelegate.Equals(eventDelegate) == true))) {
+                                    && (eventSinkHelper.m_StatusDelegate.Equals(eventDelegate)))) {
                             this.m_aEventSinkHelpers.RemoveAt(eventSinkIndex);
                             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
                             // eventSinkCount was read before RemoveAt, so a value of 1 means the
@@ -125,9 +105,7 @@ namespace MaxExchEventsLib
                     this.Init();
                 }
                 global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = new global::MaxExchEventsLib.IMaxExchEvents_SinkHelper();
-                int tempCookie = 0;
-                this.m_ConnectionPoint.Advise(eventSinkHelper, out tempCookie);
-                eventSinkHelper.m_dwCookie = tempCookie;
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out eventSinkHelper.m_dwCookie);
                 eventSinkHelper.m_CurrentStateDelegate = eventDelegate;
                 this.m_aEventSinkHelpers.Add(eventSinkHelper);
             } finally {
@@ -142,10 +120,10 @@ namespace MaxExchEventsLib
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int eventSinkCount = this.m_aEventSinkHelpers.Count;
-                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex = (eventSinkIndex + 1)) {
+                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex++) {
                         global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = ((global::MaxExchEventsLib.IMaxExchEvents_SinkHelper)(this.m_aEventSinkHelpers[eventSinkIndex]));
                         if (((eventSinkHelper.m_CurrentStateDelegate != null) 
-                                    && (eventSinkHelper.m_CurrentStateDelegate.Equals(eventDelegate) == true))) {
+                                    && (eventSinkHelper.m_CurrentStateDelegate.Equals(eventDelegate)))) {
                             this.m_aEventSinkHelpers.RemoveAt(eventSinkIndex);
                             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
                             // The last subscription of any event kind releases the shared
@@ -174,9 +152,7 @@ namespace MaxExchEventsLib
                     this.Init();
                 }
                 global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = new global::MaxExchEventsLib.IMaxExchEvents_SinkHelper();
-                int tempCookie = 0;
-                this.m_ConnectionPoint.Advise(eventSinkHelper, out tempCookie);
-                eventSinkHelper.m_dwCookie = tempCookie;
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out eventSinkHelper.m_dwCookie);
                 eventSinkHelper.m_ProgressDelegate = eventDelegate;
                 this.m_aEventSinkHelpers.Add(eventSinkHelper);
             } finally {
@@ -191,10 +167,10 @@ namespace MaxExchEventsLib
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int eventSinkCount = this.m_aEventSinkHelpers.Count;
-                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex = (eventSinkIndex + 1)) {
+                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex++) {
                         global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = ((global::MaxExchEventsLib.IMaxExchEvents_SinkHelper)(this.m_aEventSinkHelpers[eventSinkIndex]));
                         if (((eventSinkHelper.m_ProgressDelegate != null) 
-                                    && (eventSinkHelper.m_ProgressDelegate.Equals(eventDelegate) == true))) {
+                                    && (eventSinkHelper.m_ProgressDelegate.Equals(eventDelegate)))) {
                             this.m_aEventSinkHelpers.RemoveAt(eventSinkIndex);
                             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
                             if ((eventSinkCount == 1)) {
@@ -220,9 +196,7 @@ namespace MaxExchEventsLib
                     this.Init();
                 }
                 global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = new global::MaxExchEventsLib.IMaxExchEvents_SinkHelper();
-                int tempCookie = 0;
-                this.m_ConnectionPoint.Advise(eventSinkHelper, out tempCookie);
-                eventSinkHelper.m_dwCookie = tempCookie;
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out eventSinkHelper.m_dwCookie);
                 eventSinkHelper.m_ProcessSiteInfoDelegate = eventDelegate;
                 this.m_aEventSinkHelpers.Add(eventSinkHelper);
             } finally {
@@ -238,10 +212,10 @@ namespace MaxExchEventsLib
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int eventSinkCount = this.m_aEventSinkHelpers.Count;
-                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex = (eventSinkIndex + 1)) {
+                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex++) {
                         global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = ((global::MaxExchEventsLib.IMaxExchEvents_SinkHelper)(this.m_aEventSinkHelpers[eventSinkIndex]));
                         if (((eventSinkHelper.m_ProcessSiteInfoDelegate != null) 
-                                    && (eventSinkHelper.m_ProcessSiteInfoDelegate.Equals(eventDelegate) == true))) {
+                                    && (eventSinkHelper.m_ProcessSiteInfoDelegate.Equals(eventDelegate)))) {
                             this.m_aEventSinkHelpers.RemoveAt(eventSinkIndex);
                             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
                             if ((eventSinkCount == 1)) {
@@ -267,9 +241,7 @@ namespace MaxExchEventsLib
                     this.Init();
                 }
                 global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = new global::MaxExchEventsLib.IMaxExchEvents_SinkHelper();
-                int tempCookie = 0;
-                this.m_ConnectionPoint.Advise(eventSinkHelper, out tempCookie);
-                eventSinkHelper.m_dwCookie = tempCookie;
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out eventSinkHelper.m_dwCookie);
                 eventSinkHelper.m_OpenMessageBoxDelegate = eventDelegate;
                 this.m_aEventSinkHelpers.Add(eventSinkHelper);
             } finally {
@@ -285,10 +257,10 @@ namespace MaxExchEventsLib
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int eventSinkCount = this.m_aEventSinkHelpers.Count;
-                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex = (eventSinkIndex + 1)) {
+                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex++) {
                         global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = ((global::MaxExchEventsLib.IMaxExchEvents_SinkHelper)(this.m_aEventSinkHelpers[eventSinkIndex]));
                         if (((eventSinkHelper.m_OpenMessageBoxDelegate != null) 
-                                    && (eventSinkHelper.m_OpenMessageBoxDelegate.Equals(eventDelegate) == true))) {
+                                    && (eventSinkHelper.m_OpenMessageBoxDelegate.Equals(eventDelegate)))) {
                             this.m_aEventSinkHelpers.RemoveAt(eventSinkIndex);
                             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
                             if ((eventSinkCount == 1)) {
@@ -314,9 +286,7 @@ namespace MaxExchEventsLib
                     this.Init();
                 }
                 global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = new global::MaxExchEventsLib.IMaxExchEvents_SinkHelper();
-                int tempCookie = 0;
-                this.m_ConnectionPoint.Advise(eventSinkHelper, out tempCookie);
-                eventSinkHelper.m_dwCookie = tempCookie;
+                this.m_ConnectionPoint.Advise(eventSinkHelper, out eventSinkHelper.m_dwCookie);
                 eventSinkHelper.m_CloseMessageBoxDelegate = eventDelegate;
                 this.m_aEventSinkHelpers.Add(eventSinkHelper);
             } finally {
@@ -332,10 +302,10 @@ namespace MaxExchEventsLib
             try {
                 if ((this.m_aEventSinkHelpers != null)) {
                     int eventSinkCount = this.m_aEventSinkHelpers.Count;
-                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex = (eventSinkIndex + 1)) {
+                    for (int eventSinkIndex = 0; (eventSinkIndex < eventSinkCount); eventSinkIndex++) {
                         global::MaxExchEventsLib.IMaxExchEvents_SinkHelper eventSinkHelper = ((global::MaxExchEventsLib.IMaxExchEvents_SinkHelper)(this.m_aEventSinkHelpers[eventSinkIndex]));
                         if (((eventSinkHelper.m_CloseMessageBoxDelegate != null) 
-                                    && (eventSinkHelper.m_CloseMessageBoxDelegate.Equals(eventDelegate) == true))) {
+                                    && (eventSinkHelper.m_CloseMessageBoxDelegate.Equals(eventDelegate)))) {
                             this.m_aEventSinkHelpers.RemoveAt(eventSinkIndex);
                             this.m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
                             if ((eventSinkCount == 1)) {
