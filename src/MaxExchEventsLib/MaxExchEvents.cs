@@ -1,9 +1,9 @@
-// The interop pieces the component's type library gives and the sources lacked: the coclass
-// interface MaxExchEvents, the event interface IMaxExchEvents_Event and the rest of the event
-// provider. MaxExchEvents names a small managed coclass (MaxExchEventsObject) instead of the COM
-// class itself: Mono ignores [ComEventInterface], so the object behind `New MaxExchEvents` routes
-// its events through the project's own IMaxExchEvents_EventProvider explicitly (what the .NET
-// runtime does implicitly for a COM object), and forwards the methods to the COM object.
+// The rest of the component's interop types: the coclass interface MaxExchEvents, the event
+// interface IMaxExchEvents_Event and the rest of the event provider. MaxExchEvents names a small
+// managed coclass (MaxExchEventsObject) instead of the COM class itself: Mono ignores
+// [ComEventInterface], so the object behind `New MaxExchEvents` routes its events through the
+// project's own IMaxExchEvents_EventProvider explicitly (what the .NET runtime does implicitly for
+// a COM object), and forwards the methods to the COM object.
 namespace MaxExchEventsLib
 {
     using System;
