@@ -21,7 +21,7 @@ Public Class frmConnSites
 
     Private Sub GetConnectedSites()
 
-        Dim lRetCode As Integer = 123321
+        Dim lRetCode As Integer = VARIABLE_INTEGER_INITIALVALUE
         Dim lCntr As Integer
         Dim lvItem As ListViewItem
         Dim sDirOutg, sDirIncm As String
@@ -39,7 +39,7 @@ Public Class frmConnSites
         ' 123321 is read as no server response and any other nonzero code as a function error;
         ' only 0 fills the list.
         Select Case lRetCode
-            Case 123321
+            Case VARIABLE_INTEGER_INITIALVALUE
                 MsgBox(sNoSvrResponse & " [GetConnectedSites]", MsgBoxStyle.OkOnly, sMainFormTitle)
                 Exit Sub
             Case 0

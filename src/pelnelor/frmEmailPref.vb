@@ -23,11 +23,11 @@ Public Class frmEmailPref
     ''' value is shown with its code.
     ''' </summary>
     Private Sub GetEmailPrefs()
-        Dim retval As Integer = 123321
+        Dim retval As Integer = VARIABLE_INTEGER_INITIALVALUE
 
         retval = GetEmailTypeW(m_iEmailType, m_sLoginId, m_sEncryptedPwd)
         Select Case retval
-            Case 123321
+            Case VARIABLE_INTEGER_INITIALVALUE
                 MsgBox(sNoSvrResponse & " [GetEmailPrefs, GetEmailTypeW]", MsgBoxStyle.OkOnly, sMainFormTitle)
             Case 0
                 ' Types 0 and 1 both select Outlook, -1 and 2 select Exchange, and unrecognised
@@ -70,11 +70,11 @@ Public Class frmEmailPref
                 MsgBox(sFunctionErrIn & " [GetEmailPrefs, GetEmailTypeW: " & retval & "]", MsgBoxStyle.OkOnly, sMainFormTitle)
         End Select
 
-        retval = 123321
+        retval = VARIABLE_INTEGER_INITIALVALUE
         retval = GetEmailOptsW(m_iMaxPacketSize, m_bPartialPacketWarning, m_bSevenBitInternetFormat)
 
         Select Case retval
-            Case 123321
+            Case VARIABLE_INTEGER_INITIALVALUE
                 MsgBox(sNoSvrResponse & " [GetEmailPrefs, GetEmailOptsW]", MsgBoxStyle.OkOnly, sMainFormTitle)
             Case 0
                 ' The size must be set before the 7-bit box. Checking chkUse7bit fires its
@@ -91,7 +91,7 @@ Public Class frmEmailPref
         ' This stays 7 when no option is checked.
         Dim iEmailType As Integer = 7 'Other email system
         Dim iMaxsize As Integer
-        Dim retval As Integer = 123321
+        Dim retval As Integer = VARIABLE_INTEGER_INITIALVALUE
         Dim bSevenBit As Boolean
         Dim bPartialWarn As Boolean
 
@@ -134,7 +134,7 @@ Public Class frmEmailPref
 
             Select Case retval
                 Case 0
-                Case 123321
+                Case VARIABLE_INTEGER_INITIALVALUE
                     MsgBox(sNoSvrResponse & " [SetEmailPrefs, SetEmailTypeW]", MsgBoxStyle.OkOnly, sMainFormTitle)
                 Case Else
                     MsgBox(sFunctionErrIn & " [SetEmailPrefs, SetEmailTypeW: " & retval & "]", MsgBoxStyle.OkOnly, sMainFormTitle)
@@ -146,12 +146,12 @@ Public Class frmEmailPref
         iMaxsize = Val(txtMaxSize.Text)
         bSevenBit = chkUse7bit.Checked
         bPartialWarn = chkShowPartWarn.Checked
-        retval = 123321
+        retval = VARIABLE_INTEGER_INITIALVALUE
         retval = SetEmailOptsW(iMaxsize, bPartialWarn, bSevenBit)
 
         Select Case retval
             Case 0
-            Case 123321
+            Case VARIABLE_INTEGER_INITIALVALUE
                 MsgBox(sNoSvrResponse & " [SetEmailPrefs, SetEmailOptsW]", MsgBoxStyle.OkOnly, sMainFormTitle)
             Case Else
                 MsgBox(sFunctionErrIn & " [SetEmailPrefs, SetEmailOptsW: " & retval & "]", MsgBoxStyle.OkOnly, sMainFormTitle)

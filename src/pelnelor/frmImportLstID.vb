@@ -57,11 +57,11 @@ Public Class frmImportLstID
     Private Sub PopulateFavorites()
         ' A return of 123321 is reported as no server response. Any other non-zero value is
         ' reported as a function error.
-        iRet = 123321
+        iRet = VARIABLE_INTEGER_INITIALVALUE
 
         iRet = GetFavoritesW(Me.sAddressBook, m_FavData)
         If iRet <> 0 Then
-            If iRet <> 123321 Then
+            If iRet <> VARIABLE_INTEGER_INITIALVALUE Then
                 MsgBox(sFunctionErrIn & " [PopulateFavorites: " & iRet & "]", , sMainFormTitle)
             Else
                 MsgBox(sNoSvrResponse & " [PopulateFavorites]", , sMainFormTitle)
@@ -86,7 +86,7 @@ Public Class frmImportLstID
     Private Sub DoImportListInitial()
         ' With no list chosen there is nothing to import, and the dialog stays as it is.
         If Me.lstList.SelectedItem Is Nothing Then Exit Sub
-        iRet = 123321
+        iRet = VARIABLE_INTEGER_INITIALVALUE
         iCurrentStateSource = 6
         If bDebugLog Then DebugTestPrint(Now & ":  iCurrentStateSource just set to " & _
                 "EVENT_CURRENTSTATE_SOURCE_IMPORTINGLISTINITDIST = " & 6)
@@ -96,7 +96,7 @@ Public Class frmImportLstID
         iListID = CInt(FavDta.StringKey)
         iRet = ImportLstInitialDistLstW(Me.sAddressBook, iListID)
         If iRet <> 0 Then
-            If iRet <> 123321 Then
+            If iRet <> VARIABLE_INTEGER_INITIALVALUE Then
                 MsgBox(sFunctionErrIn & " [DoImportListInitial: " & iRet & "]", , sMainFormTitle)
             Else
                 MsgBox(sNoSvrResponse & " [DoImportListInitial]", , sMainFormTitle)

@@ -27,10 +27,10 @@ Public Class frmLoggingPref
 
         ' 123321 means no server response, 0 success, anything else an error code shown in the
         ' message.
-        iCRV = 123321
+        iCRV = VARIABLE_INTEGER_INITIALVALUE
         iCRV = GetLoggingOptsW(m_bServerActivity, m_bPacketSummary, m_iDetail, m_iSummaryDetail)
         Select Case iCRV
-        Case 123321
+        Case VARIABLE_INTEGER_INITIALVALUE
             MsgBox(sNoSvrResponse & " [GetLoggingPrefs]", , sMainFormTitle)
             Exit Sub
         Case 0
@@ -76,7 +76,7 @@ Public Class frmLoggingPref
         'Variables
         Dim iCRV As Integer
 
-        iCRV = 123321
+        iCRV = VARIABLE_INTEGER_INITIALVALUE
         Dim bServerActivity As Boolean
         Dim bPacketSummary As Boolean
         ' These defaults are sent when no option in a group is checked, e.g. after a failed load:
@@ -113,7 +113,7 @@ Public Class frmLoggingPref
         Select Case iCRV
         Case 0
             'Success
-        Case 123321
+        Case VARIABLE_INTEGER_INITIALVALUE
             MsgBox(sNoSvrResponse & " [SetLoggingPrefs]", , sMainFormTitle)
         Case Else
             MsgBox(sFunctionErrIn & " [SetLoggingPrefs: " & iCRV & "]", , sMainFormTitle)

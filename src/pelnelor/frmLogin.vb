@@ -26,13 +26,13 @@ Public Class frmLogin
         maxEEventsEncr.Encrypt(txtPassword.Text, sMasterPassword)
 
         'Authenticate the entered user ID and password
-        iCRV = 123321
+        iCRV = VARIABLE_INTEGER_INITIALVALUE
         ' In state 3 OK does nothing: no login, no message, and the dialog stays open.
         If iCurrentState <> 3 Then
             iCRV = LoginW(txtUserID.Text, sMasterPassword)
-            If iCRV <> 0 And iCRV <> 123321 And iCRV <> 1 Then
+            If iCRV <> 0 And iCRV <> VARIABLE_INTEGER_INITIALVALUE And iCRV <> 1 Then
                 MsgBox(sFunctionErrIn & " [Login: " & iCRV & "]", , sMainFormTitle)
-            ElseIf iCRV = 123321 Then
+            ElseIf iCRV = VARIABLE_INTEGER_INITIALVALUE Then
                 MsgBox(sNoSvrResponse & " [Login]", , sMainFormTitle)
             ElseIf iCRV = 1 Then
                 ' Code 1 keeps the dialog open with focus on the password for another try.

@@ -12,7 +12,7 @@ Public Class frmSynchAB
 
     Private Sub GetSyncABData()
         Const E_SUCCESS = 0
-        Const E_NO_SVR_RESPONSE = 123321
+        Const E_NO_SVR_RESPONSE = VARIABLE_INTEGER_INITIALVALUE
         Dim sDSN As String = "" ' returns the DSN of the server
         Dim sSvrAddr As String = "" ' returns the address of the server
         Dim lABid As Integer = 0 ' returns the Address Book ID

@@ -63,12 +63,12 @@ Public Class frmTimingPref
         Dim iHour As Integer, iMinutes As Integer
 
 
-        iRet = 123321 'start with this value always before calling the function
+        iRet = VARIABLE_INTEGER_INITIALVALUE 'start with this value always before calling the function
         iRet = GetProcessingTypeW(m_iProcessingType)
         ' 123321 is read as no server response, 0 as success, and any other value is shown to the
         ' user as an error code.
         Select Case iRet
-            Case 123321
+            Case VARIABLE_INTEGER_INITIALVALUE
                 MsgBox(sNoSvrResponse & " [GetTimingPrefs, GetProcessingTypeW]", , sMainFormTitle)
             Case 0
                 ' 1 is manual, 2 is simultaneous and 3 is independent. Any other stored value
@@ -87,10 +87,10 @@ Public Class frmTimingPref
                 MsgBox(sFunctionErrIn & " [GetTimingPrefs  calling GetProcessingTypeW: " & iRet & "]", , sMainFormTitle)
         End Select
 
-        iRet = 123321 'start with this value always before calling the function
+        iRet = VARIABLE_INTEGER_INITIALVALUE 'start with this value always before calling the function
         iRet = GetSyncProcessSchedW(m_iHour_PS, m_iMinute_PS, m_iSecond_PS, m_iInterval_PS, m_iUnits_PS)
         Select Case iRet
-            Case 123321
+            Case VARIABLE_INTEGER_INITIALVALUE
                 MsgBox(sNoSvrResponse & " [GetTimingPrefs, GetSyncProcessSchedW]", , sMainFormTitle)
             Case 0
                 ' Moves the picker to the stored time by adding the hour and then the minute
@@ -111,10 +111,10 @@ Public Class frmTimingPref
                 MsgBox(sFunctionErrIn & " [GetTimingPrefs, GetSyncProcessSchedW: " & iRet & "]", , sMainFormTitle)
         End Select
 
-        iRet = 123321 'start with this value always before calling the function
+        iRet = VARIABLE_INTEGER_INITIALVALUE 'start with this value always before calling the function
         iRet = GetSyncTransportSchedW(m_iHour_TS, m_iMinute_TS, m_iSecond_TS, m_iInterval_TS, m_iUnits_TS)
         Select Case iRet
-            Case 123321
+            Case VARIABLE_INTEGER_INITIALVALUE
                 MsgBox(sNoSvrResponse & " [GetTimingPrefs, GetSyncTransportSchedW]", , sMainFormTitle)
             Case 0
                 iHour = m_iHour_TS - Me.dtpFirstTranspAt.Value.Hour
@@ -135,13 +135,13 @@ Public Class frmTimingPref
     Private Sub SetTimingPrefs()
         Dim iRet As Integer
         'Manual
-        iRet = 123321
+        iRet = VARIABLE_INTEGER_INITIALVALUE
         ' The three options share one group box, so only one of these blocks runs.
         If Me.optManual.Checked Then
             iRet = SetToManualProcessingW()
             Select Case iRet
                 Case 0
-                Case 123321
+                Case VARIABLE_INTEGER_INITIALVALUE
                     MsgBox(sNoSvrResponse & " [SetTimingPrefs, SetToManualProcessingW]", , sMainFormTitle)
                 Case Else
                     MsgBox(sFunctionErrIn & " [SetTimingPrefs, SetToManualProcessingW: " & iRet & "]", , sMainFormTitle)
@@ -163,7 +163,7 @@ Public Class frmTimingPref
             iRet = SetSimultaneousProcessingW(h, m, s, i, u)
             Select Case iRet
                 Case 0
-                Case 123321
+                Case VARIABLE_INTEGER_INITIALVALUE
                     MsgBox(sNoSvrResponse & " [SetTimingPrefs, SetSimultaneousProcessingW]", , sMainFormTitle)
                 Case Else
                     MsgBox(sFunctionErrIn & " [SetTimingPrefs, SetSimultaneousProcessingW: " & iRet & "]", , sMainFormTitle)
@@ -190,7 +190,7 @@ Public Class frmTimingPref
             iRet = SetIndependentProcessingW(hp, hpm, hps, hpi, hpu, ht, htm, hts, hti, htu)
             Select Case iRet
                 Case 0
-                Case 123321
+                Case VARIABLE_INTEGER_INITIALVALUE
                     MsgBox(sNoSvrResponse & " [SetTimingPrefs, SetIndependentProcessingW]", , sMainFormTitle)
                 Case Else
                     MsgBox(sFunctionErrIn & " [SetTimingPrefs, SetIndependentProcessingW: " & iRet & "]", , sMainFormTitle)
