@@ -47,7 +47,7 @@ Public Class FrmSynchedFolders
         ' Only a zero result fills the list. Any other result leaves it empty and Properties stays
         ' disabled.
         Dim hr As Integer = GetSynchronizedAddrBksW(sAddressBook, SynchronizedAddrBooks)
-        If hr = 0 Then  ' E_SUCCESS
+        If hr = EC_SUCCESS Then
             Dim iIndex As Integer
             For iIndex = 0 To SynchronizedAddrBooks.GetUpperBound(0)
                 Dim lvi As ListViewItem = ListViewAddrBks.Items.Add(SynchronizedAddrBooks(iIndex).bstrAddressBook)

@@ -96,10 +96,9 @@ Module Module1
     'original value, we're connected and ITS OK TO CONTINUE!!!
     Public Const VARIABLE_INTEGER_INITIALVALUE = 123321
     ''' <summary>
-    ''' -1 equals EVENT_CURRENTSTATE_SOURCE_UNKNOWN, so the source reads as unknown until something
-    ''' assigns it.
+    ''' The source reads as unknown until something assigns it.
     ''' </summary>
-    Public iCurrentStateSource As Integer = -1
+    Public iCurrentStateSource As Integer = EVENT_CURRENTSTATE_SOURCE_UNKNOWN
     Public iCurrentState As Integer = VARIABLE_INTEGER_INITIALVALUE
     'end of new constants
 

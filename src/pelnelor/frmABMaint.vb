@@ -131,19 +131,19 @@ Partial Public Class frmABMaint
         chkWeekly.Checked = m_bABMSchOn
 
         Select Case m_iDayOfWeek
-            Case 1
+            Case DAY_MONDAY
                 cboDays.Text = sMon
-            Case 2
+            Case DAY_TUESDAY
                 cboDays.Text = sTue
-            Case 3
+            Case DAY_WEDNESDAY
                 cboDays.Text = sWed
-            Case 4
+            Case DAY_THURSDAY
                 cboDays.Text = sThu
-            Case 5
+            Case DAY_FRIDAY
                 cboDays.Text = sFri
-            Case 6
+            Case DAY_SATURDAY
                 cboDays.Text = sSat
-            Case 7
+            Case DAY_SUNDAY
                 cboDays.Text = sSun
             Case Else
                 cboDays.Text = sSat     ' Default to Saturday
@@ -228,21 +228,21 @@ GetSettings:
         ' Mirrors the load mapping; any text not in the list is saved as Saturday (6).
         Select Case cboDays.Text
             Case sMon
-                iDayOfWeek = 1
+                iDayOfWeek = DAY_MONDAY
             Case sTue
-                iDayOfWeek = 2
+                iDayOfWeek = DAY_TUESDAY
             Case sWed
-                iDayOfWeek = 3
+                iDayOfWeek = DAY_WEDNESDAY
             Case sThu
-                iDayOfWeek = 4
+                iDayOfWeek = DAY_THURSDAY
             Case sFri
-                iDayOfWeek = 5
+                iDayOfWeek = DAY_FRIDAY
             Case sSat
-                iDayOfWeek = 6
+                iDayOfWeek = DAY_SATURDAY
             Case sSun
-                iDayOfWeek = 7
+                iDayOfWeek = DAY_SUNDAY
             Case Else
-                iDayOfWeek = 6      ' Default to Saturday
+                iDayOfWeek = DAY_SATURDAY      ' Default to Saturday
         End Select
 
         Dim iHour As Integer

@@ -58,20 +58,20 @@ Public Class frmConnSites
             ' Codes 7 and 5 both show as FTP. An unlisted code adds no cell, so the direction text
             ' would move into the Transport column.
             Select Case m_ConnSiteData(lCntr).lTransportType
-                Case 7, 5  ' ftp
+                Case CONNECTEDSITES_TRNSP_FTP2, CONNECTEDSITES_TRNSP_FTP
                     lvItem.SubItems.Add(sTrnspFTP)
-                Case 4  'network transport
+                Case CONNECTEDSITES_TRNSP_NTWRK
                     lvItem.SubItems.Add(sTrnspNet)
-                Case 8  'HTTP
+                Case CONNECTEDSITES_TRNSP_HTTP
                     lvItem.SubItems.Add("HTTP")
             End Select
 
             Select Case m_ConnSiteData(lCntr).lDirection
 
-                Case 0
+                Case CONNECTEDSITES_DIRECTION_OUTGOING
                     lvItem.SubItems.Add(sDirOutg)
 
-                Case 1
+                Case CONNECTEDSITES_DIRECTION_INCOMING
                     lvItem.SubItems.Add(sDirIncm)
 
             End Select

@@ -34,30 +34,30 @@ Public Class frmEmailPref
                 ' values fall to Other. Saving writes only 0, 2, 3, 5, 6 or 7, so a loaded 1, -1
                 ' or unknown type always counts as changed on OK and is rewritten.
                 Select Case m_iEmailType
-                    Case 0
+                    Case EMPREF_MSMAIL_OUTLOOK
                         optOutlook.Checked = True
                         TextBoxLoginId.Text = m_sLoginId
-                    Case 1
+                    Case EMPREF_MSMAIL_OUTLOOKEXPRESS
                         optOutlook.Checked = True
                         TextBoxLoginId.Text = m_sLoginId
-                    Case -1, 2
+                    Case EMPREF_OFFOLD, EMPREF_MSEXCS
                         optMicrosoftES.Checked = True
                         TextBoxLoginId.Text = m_sLoginId
-                    Case 3
+                    Case EMPREF_LTMAIL
                         optLotusMail.Checked = True
                         TextBoxLoginId.Text = m_sLoginId
                         ' For password-based types the box is filled with the stored encrypted
                         ' text, not the plain password.
                         TextBoxLoginPwd.Text = m_sEncryptedPwd
-                    Case 5
+                    Case EMPREF_LTCCML
                         optLotusCC.Checked = True
                         TextBoxLoginId.Text = m_sLoginId
                         TextBoxLoginPwd.Text = m_sEncryptedPwd
-                    Case 6
+                    Case EMPREF_NOVGRW
                         optNovellGW.Checked = True
                         TextBoxLoginId.Text = m_sLoginId
                         TextBoxLoginPwd.Text = m_sEncryptedPwd
-                    Case 7
+                    Case EMPREF_OTHER
                         optOtherEm.Checked = True
                         TextBoxLoginId.Text = m_sLoginId
                         TextBoxLoginPwd.Text = m_sEncryptedPwd
@@ -89,29 +89,29 @@ Public Class frmEmailPref
 
     Private Sub SetEmailPrefs()
         ' This stays 7 when no option is checked.
-        Dim iEmailType As Integer = 7 'Other email system
+        Dim iEmailType As Integer = EMPREF_OTHER
         Dim iMaxsize As Integer
         Dim retval As Integer = VARIABLE_INTEGER_INITIALVALUE
         Dim bSevenBit As Boolean
         Dim bPartialWarn As Boolean
 
         If optOutlook.Checked = True Then
-            iEmailType = 0
+            iEmailType = EMPREF_MSMAIL_OUTLOOK
         End If
         If optMicrosoftES.Checked = True Then
-            iEmailType = 2
+            iEmailType = EMPREF_MSEXCS
         End If
         If optLotusMail.Checked = True Then
-            iEmailType = 3
+            iEmailType = EMPREF_LTMAIL
         End If
         If optLotusCC.Checked = True Then
-            iEmailType = 5
+            iEmailType = EMPREF_LTCCML
         End If
         If optNovellGW.Checked = True Then
-            iEmailType = 6
+            iEmailType = EMPREF_NOVGRW
         End If
         If optOtherEm.Checked = True Then
-            iEmailType = 7
+            iEmailType = EMPREF_OTHER
         End If
         ' The type and login are sent only when something differs. m_sPassword starts empty, so a
         ' loaded encrypted password counts as a change on the first save.

@@ -87,9 +87,9 @@ Public Class frmImportLstID
         ' With no list chosen there is nothing to import, and the dialog stays as it is.
         If Me.lstList.SelectedItem Is Nothing Then Exit Sub
         iRet = VARIABLE_INTEGER_INITIALVALUE
-        iCurrentStateSource = 6
+        iCurrentStateSource = EVENT_CURRENTSTATE_SOURCE_IMPORTINGLISTINITDIST
         If bDebugLog Then DebugTestPrint(Now & ":  iCurrentStateSource just set to " & _
-                "EVENT_CURRENTSTATE_SOURCE_IMPORTINGLISTINITDIST = " & 6)
+                "EVENT_CURRENTSTATE_SOURCE_IMPORTINGLISTINITDIST = " & EVENT_CURRENTSTATE_SOURCE_IMPORTINGLISTINITDIST)
         Dim iListID As Integer
         ' FavDta is kept for ContinueNext, which shows its StringMain once the server is ready.
         FavDta = CType(Me.lstList.SelectedItem, MultItem)

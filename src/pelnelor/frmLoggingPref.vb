@@ -45,11 +45,11 @@ Public Class frmLoggingPref
         chkMaintPackSumm.Checked = m_bPacketSummary
         ' Detail codes: 0 low, 1 medium, 2 high. An unknown code shows as medium.
         Select Case m_iDetail
-        Case 0
+        Case LGPREF_LOGLEV_LOW
             optLow.Checked = True
-        Case 1
+        Case LGPREF_LOGLEV_MED
             optMedium.Checked = True
-        Case 2
+        Case LGPREF_LOGLEV_HIGH
             optHigh.Checked = True
         Case Else
             optMedium.Checked = True
@@ -58,11 +58,11 @@ Public Class frmLoggingPref
         ' Summary codes: 0 every packet, 1 every site, 2 every processing session. An unknown code
         ' shows as every packet.
         Select Case m_iSummaryDetail
-        Case 0
+        Case LGPREF_SUMFRQ_EVPCK
             optEveryPacket.Checked = True
-        Case 1
+        Case LGPREF_SUMFRQ_EVSITE
             optEverySite.Checked = True
-        Case 2
+        Case LGPREF_SUMFRQ_EVPSES
             optEveryProcSes.Checked = True
         Case Else
             optEveryPacket.Checked = True
@@ -81,8 +81,8 @@ Public Class frmLoggingPref
         Dim bPacketSummary As Boolean
         ' These defaults are sent when no option in a group is checked, e.g. after a failed load:
         ' detail 1, summary 0.
-        Dim iDetail As Integer = 1
-        Dim iSummaryDetail As Integer = 0
+        Dim iDetail As Integer = LGPREF_LOGLEV_MED
+        Dim iSummaryDetail As Integer = LGPREF_SUMFRQ_EVPCK
 
         'Reset variables from control values
         bServerActivity = chkMaintSvrAct.Checked
@@ -90,23 +90,23 @@ Public Class frmLoggingPref
 
         ' Codes must match those read in GetLoggingPrefs.
         If optLow.Checked Then
-            iDetail = 0
+            iDetail = LGPREF_LOGLEV_LOW
         End If
         If optMedium.Checked Then
-            iDetail = 1
+            iDetail = LGPREF_LOGLEV_MED
         End If
         If optHigh.Checked Then
-            iDetail = 2
+            iDetail = LGPREF_LOGLEV_HIGH
         End If
 
         If optEveryPacket.Checked Then
-            iSummaryDetail = 0
+            iSummaryDetail = LGPREF_SUMFRQ_EVPCK
         End If
         If optEverySite.Checked Then
-            iSummaryDetail = 1
+            iSummaryDetail = LGPREF_SUMFRQ_EVSITE
         End If
         If optEveryProcSes.Checked Then
-            iSummaryDetail = 2
+            iSummaryDetail = LGPREF_SUMFRQ_EVPSES
         End If
 
         iCRV = SetLoggingOptsW(bServerActivity, bPacketSummary, iDetail, iSummaryDetail)

@@ -28,13 +28,13 @@ Public Class frmLogin
         'Authenticate the entered user ID and password
         iCRV = VARIABLE_INTEGER_INITIALVALUE
         ' In state 3 OK does nothing: no login, no message, and the dialog stays open.
-        If iCurrentState <> 3 Then
+        If iCurrentState <> CURRENTSTATE_SHUTDOWN Then
             iCRV = LoginW(txtUserID.Text, sMasterPassword)
-            If iCRV <> 0 And iCRV <> VARIABLE_INTEGER_INITIALVALUE And iCRV <> 1 Then
+            If iCRV <> 0 And iCRV <> VARIABLE_INTEGER_INITIALVALUE And iCRV <> ERROR_INVALIDUSERPASSWORD Then
                 MsgBox(sFunctionErrIn & " [Login: " & iCRV & "]", , sMainFormTitle)
             ElseIf iCRV = VARIABLE_INTEGER_INITIALVALUE Then
                 MsgBox(sNoSvrResponse & " [Login]", , sMainFormTitle)
-            ElseIf iCRV = 1 Then
+            ElseIf iCRV = ERROR_INVALIDUSERPASSWORD Then
                 ' Code 1 keeps the dialog open with focus on the password for another try.
                 MsgBox("Incorrect password.", , sMainFormTitle)
                 txtPassword.Select()

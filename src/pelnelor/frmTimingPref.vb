@@ -74,11 +74,11 @@ Public Class frmTimingPref
                 ' 1 is manual, 2 is simultaneous and 3 is independent. Any other stored value
                 ' shows as simultaneous.
                 Select Case m_iProcessingType
-                    Case 1
+                    Case PRSTYP_MANUAL
                         optManual.Checked = True
-                    Case 2
+                    Case PRSTYP_SIMULT
                         optSimult.Checked = True
-                    Case 3
+                    Case PRSTYP_INDEPT
                         optIndependent.Checked = True
                     Case Else
                         optSimult.Checked = True
