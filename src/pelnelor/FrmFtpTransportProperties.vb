@@ -32,12 +32,11 @@ Partial Public Class FrmFtpTransportProperties
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         Dim AddrBkId As Integer
         Dim lRet As Integer
-        Dim Addr As Object
-        Dim Val As Integer
+        Dim iPort As Integer
         Dim bInvalidFtpPort As Boolean = False
 
         ' A port is checked as a whole number, since a pasted text bypasses the KeyPress filter.
-        If TextBoxSvrAddr.Text.Length > 0 And Not Integer.TryParse(TextBoxPort.Text, Val) Then
+        If TextBoxSvrAddr.Text.Length > 0 And Not Integer.TryParse(TextBoxPort.Text, iPort) Then
             MsgBox("Primary FTP port cannot be empty.", MsgBoxStyle.Exclamation, "MaxExchange")
             TextBoxPort.Focus()
             Exit Sub
@@ -49,7 +48,7 @@ Partial Public Class FrmFtpTransportProperties
             Exit Sub
         End If
 
-        If TextBoxSvrAddr2.Text.Length > 0 And Not Integer.TryParse(TextBoxPort2.Text, Val) Then
+        If TextBoxSvrAddr2.Text.Length > 0 And Not Integer.TryParse(TextBoxPort2.Text, iPort) Then
             MsgBox("Secondary FTP port cannot be empty.", MsgBoxStyle.Exclamation, "MaxExchange")
             TextBoxPort2.Focus()
             Exit Sub
@@ -85,9 +84,9 @@ Partial Public Class FrmFtpTransportProperties
                 ' if the current password
                 ' in its raw form is not the same as the encrypted password
                 ' then, encrypt it
-                Dim addbk As MaxExchEventsLib.MaxExchEvents
-                addbk = New MaxExchEventsLib.MaxExchEventsClass
-                addbk.Encrypt(TextBoxPwd.Text, sEncryptedPwd)
+                Dim maxEEventsEncr As MaxExchEventsLib.MaxExchEvents
+                maxEEventsEncr = New MaxExchEventsLib.MaxExchEventsClass
+                maxEEventsEncr.Encrypt(TextBoxPwd.Text, sEncryptedPwd)
             End If
             ' Both addresses and the password are written in one call, even when only one of them
             ' changed.
@@ -102,8 +101,8 @@ Partial Public Class FrmFtpTransportProperties
         ' A port cleared to empty is never saved. A port with an address is a whole number (checked
         ' above) and the box holds at most five characters, so it stays within 0 to 99999.
         If sOldFtpPort <> TextBoxPort.Text And TextBoxPort.Text.Length > 0 Then
-            Val = Integer.Parse(TextBoxPort.Text)
-            lRet = SetFtpPortW(Val)
+            iPort = Integer.Parse(TextBoxPort.Text)
+            lRet = SetFtpPortW(iPort)
             If lRet <> 0 Then
                 MsgBox("Failed to save FTP port number", MsgBoxStyle.Exclamation, sMainFormTitle)
                 Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -111,8 +110,8 @@ Partial Public Class FrmFtpTransportProperties
         End If
 
         If sOldFtpPort2 <> TextBoxPort2.Text And TextBoxPort2.Text.Length > 0 Then
-            Val = Integer.Parse(TextBoxPort2.Text)
-            lRet = SetFtpPort2W(Val)
+            iPort = Integer.Parse(TextBoxPort2.Text)
+            lRet = SetFtpPort2W(iPort)
             If lRet <> 0 Then
                 MsgBox("Failed to save FTP port number", MsgBoxStyle.Exclamation, sMainFormTitle)
                 Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -186,8 +185,6 @@ Partial Public Class FrmFtpTransportProperties
 
         ' Only the primary-port rule is enforced here. The other pairings are checked only in OK.
         If TextBoxSvrAddr.Text.Length > 0 And TextBoxPort.Text.Length = 0 Then
-            Dim sMsg As String = "Primary FTP port cannot be empty."
-
             eventArgs.Cancel = True
             TextBoxPort.Select(0, TextBoxPort.Text.Length)
             MsgBox("Primary FTP port cannot be empty.", MsgBoxStyle.Exclamation, "MaxExchange")

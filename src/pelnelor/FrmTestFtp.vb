@@ -29,23 +29,23 @@ Public Class FrmTestFtp
     Private Sub FrmTestFtp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim iResult As Integer
         Dim sAddress As String
-        Dim sUser As String
-        Dim sPwd As String
-        Dim sDir As String
+        Dim sAddress2 As String
+        Dim sAddressBookId As String
+        Dim sEncryptedPwd As String
         Dim lMainPort As Integer
-        Dim lDataPort As Integer
+        Dim lSecondaryPort As Integer
 
         RadioButtonPassive.Checked = True
 
         sAddress = ""
-        sUser = ""
-        sPwd = ""
-        sDir = ""
+        sAddress2 = ""
+        sAddressBookId = ""
+        sEncryptedPwd = ""
         lMainPort = 21 'Default FTP port number
-        lDataPort = 21
+        lSecondaryPort = 21
         ' Only the main port is used. If the result is not zero, the port box stays empty and the
         ' Test button asks for a port.
-        iResult = GetFtpSettingsW(sAddress, sUser, sPwd, sDir, lMainPort, lDataPort)
+        iResult = GetFtpSettingsW(sAddress, sAddress2, sAddressBookId, sEncryptedPwd, lMainPort, lSecondaryPort)
 
         If (iResult = 0) Then
             TextBoxPort.Text = lMainPort.ToString

@@ -78,8 +78,7 @@ Public Module TrayApp
             sDebugFile = sAppPath + sDebugFile
             sLogFile = sAppPath + sLogFile
             Dim rm As New ResourceManager("pelnelor.Resource", System.Reflection.Assembly.GetExecutingAssembly())
-            Dim myAppIcon As System.Drawing.Icon = CType(rm.GetObject("AppIcon"), System.Drawing.Icon)
-            AppIcon.Icon = myAppIcon
+            AppIcon.Icon = CType(rm.GetObject("AppIcon"), System.Drawing.Icon)
             AppIcon.Text = sText
             SysTrayMenu.MenuItems.Add(mnuOpenMEServer)
             SysTrayMenu.MenuItems.Add(mnuExitApp)

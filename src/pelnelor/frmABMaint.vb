@@ -298,10 +298,7 @@ GetSettings:
 
         If ec <> EC_SUCCESS Then
             If chkRightNow.Checked = True Then
-                Dim s As String
-
-                s = rm.GetString("InfoNoABMaint")
-                MsgBox(s)
+                MsgBox(rm.GetString("InfoNoABMaint"))
             End If
             Exit Sub
         End If

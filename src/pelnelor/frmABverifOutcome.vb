@@ -22,7 +22,7 @@ Public Class frmABVerifOutcome
 
     End Sub
 
-    Private Sub FrmSynchedFolders_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmABVerifOutcome_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         ' KeyPreview is set in the designer, so F1 reaches this handler even when the text box has
         ' focus.
         If e.KeyCode = Windows.Forms.Keys.F1 Then Help.ShowHelp(Me, sHelpFile, "maxpeer/Address_Book_Verification_and_Recovery_Information.htm")

@@ -30,10 +30,7 @@ Public Class frmImportLstID
 
         Try
 
-            Dim sMessage As String = rm.GetString("InitDist1") & sList & rm.GetString("InitDist2")
-            Dim iStyle As MsgBoxStyle = CType(MsgBoxStyle.OkOnly, MsgBoxStyle)
-            Dim sTitle As String = Me.Text
-            MsgBox(sMessage, iStyle, sTitle)
+            MsgBox(rm.GetString("InitDist1") & sList & rm.GetString("InitDist2"), MsgBoxStyle.OkOnly, Me.Text)
 
 
         Catch eEC1 As Exception
@@ -75,7 +72,7 @@ Public Class frmImportLstID
                     Dim lstItem As MultItem
                     ' DoImportListInitial converts StringKey back with CInt, so the key text must
                     ' stay a whole number.
-                    lstItem = New MultItem(CStr(m_FavData(iCount).bstrDescription), CStr(m_FavData(iCount).lSeqNo))
+                    lstItem = New MultItem(m_FavData(iCount).bstrDescription, CStr(m_FavData(iCount).lSeqNo))
                     Me.lstList.DisplayMember = "StringMain"
                     Me.lstList.Items.Add(lstItem)
                 Next

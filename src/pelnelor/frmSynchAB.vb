@@ -13,15 +13,15 @@ Public Class frmSynchAB
     Private Sub GetSyncABData()
         Const E_SUCCESS = 0
         Const E_NO_SVR_RESPONSE = VARIABLE_INTEGER_INITIALVALUE
+        Dim sAddrBook As String = "" ' returns the name of the address book
         Dim sDSN As String = "" ' returns the DSN of the server
-        Dim sSvrAddr As String = "" ' returns the address of the server
         Dim lABid As Integer = 0 ' returns the Address Book ID
-        Dim sLastSync As String = "" ' returns the date/time of the last synchronization
+        Dim sSvrAddr As String = "" ' returns the address of the server
         Dim sRemotes As String = "" ' returns the remotes connected
 
         Dim hr As Integer = E_NO_SVR_RESPONSE
 
-        hr = GetSynchronizedAddressBookW(sAddressBook, sDSN, sSvrAddr, lABid, sLastSync, sRemotes)
+        hr = GetSynchronizedAddressBookW(sAddressBook, sAddrBook, sDSN, lABid, sSvrAddr, sRemotes)
 
         ' Success shows no message. Every other result shows its numeric code.
         Select Case (hr)
@@ -36,11 +36,11 @@ Public Class frmSynchAB
         If hr = E_SUCCESS Then
             Dim Item As ListViewItem
 
-            Item = ListView1.Items.Add(sDSN)
-            Item.SubItems.Add(sSvrAddr)
+            Item = ListView1.Items.Add(sAddrBook)
+            Item.SubItems.Add(sDSN)
             ' The ID is shown in hexadecimal, for example 255 shows as "FF".
             Item.SubItems.Add(lABid.ToString("X"))
-            Item.SubItems.Add(sLastSync)
+            Item.SubItems.Add(sSvrAddr)
             Item.SubItems.Add(sRemotes)
         End If
     End Sub

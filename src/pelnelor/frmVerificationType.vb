@@ -19,11 +19,9 @@ Public Class frmVerificationType
     ''' <summary>
     ''' KeyPreview is set on the form, so F1 reaches this handler whichever control has focus.
     ''' </summary>
-    Private Sub FrmSynchedFolders_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub frmVerificationType_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If e.KeyCode = Keys.F1 Then
-            Dim sHelpTopic As String
-            sHelpTopic = "/Verification_Options.htm"
-            Help.ShowHelp(Me, sHelpFile, "maxpeer" & sHelpTopic)
+            Help.ShowHelp(Me, sHelpFile, "maxpeer/Verification_Options.htm")
         End If
     End Sub
 End Class
