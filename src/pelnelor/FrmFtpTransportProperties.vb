@@ -142,7 +142,7 @@ Partial Public Class FrmFtpTransportProperties
         If Not System.Char.IsDigit(eventArgs.KeyChar) Then
             ' Code 8 is Backspace. It is let through so the box can still be edited, and any other
             ' non-digit is dropped with a beep.
-            If AscW(eventArgs.KeyChar) = 8 Then
+            If eventArgs.KeyChar = ChrW(Keys.Back) Then
                 eventArgs.Handled = False
             Else
                 eventArgs.Handled = True
@@ -153,7 +153,7 @@ Partial Public Class FrmFtpTransportProperties
 
     Private Sub TextBoxPort2_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxPort2.KeyPress
         If Not System.Char.IsDigit(eventArgs.KeyChar) Then
-            If AscW(eventArgs.KeyChar) = 8 Then
+            If eventArgs.KeyChar = ChrW(Keys.Back) Then
                 eventArgs.Handled = False
             Else
                 eventArgs.Handled = True

@@ -80,11 +80,11 @@ Public Class FrmHttpConnect
                     Case WebExceptionStatus.ProtocolError
                         Dim r As HttpWebResponse = _
                         CType(WebExec.Response, HttpWebResponse)
-                        Select Case CInt(r.StatusCode)
+                        Select Case r.StatusCode
 
                             ' A 403 still shows that a server answered at this address, so the
                             ' service page is tried directly instead.
-                            Case 403  ' "Forbidden"
+                            Case HttpStatusCode.Forbidden
                                 If sUrl.EndsWith("/") Then
                                     sUrl &= "MaxExchWebServiceTransport.asmx"
                                 Else

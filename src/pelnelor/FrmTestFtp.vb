@@ -193,8 +193,8 @@ Public Class FrmTestFtp
     '*****************************************************************************/
     Private Sub TextBoxPort_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxPort.KeyPress
         If Not Char.IsDigit(e.KeyChar) Then
-            ' Chr(8) is backspace, which must be allowed so digits can be deleted.
-            If e.KeyChar = Chr(8) Then
+            ' Backspace must be allowed so digits can be deleted.
+            If e.KeyChar = ChrW(Keys.Back) Then
                 e.Handled = False
             Else
                 e.Handled = True

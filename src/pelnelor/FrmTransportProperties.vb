@@ -94,7 +94,7 @@ Partial Public Class FrmTransportProperties
                                 ' A 403 from the base URL is not a failure by itself. The service
                                 ' page is requested directly, and only its failure rejects the
                                 ' address.
-                                Case 403
+                                Case HttpStatusCode.Forbidden
 
                                     If svrAddr.EndsWith("/") Then
                                         svrAddr = svrAddr + "MaxExchWebServiceTransport.asmx"
