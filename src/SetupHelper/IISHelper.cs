@@ -69,13 +69,13 @@ namespace SetupHelper
         /// <summary>
         /// Adds the web application vDirName, in parentPath ("" for the site's root), on the folder dirPath.
         /// </summary>
-        internal static int CreateVirtualDirectory3(string appCmd, string siteName, string vDirName, string dirPath, string parentPath)
+        internal static int CreateVirtualDirectory(string appCmd, string siteName, string vDirName, string dirPath, string parentPath)
         {
             return RunAppCmd(appCmd, String.Format("add app /site.name:{0} /path:{1} /physicalPath:{2}",
                 Quote(siteName), Quote(VirtualPath(parentPath, vDirName)), Quote(dirPath)));
         }
 
-        internal static int DeleteVirtualDirectory2(string appCmd, string siteName, string vDirName, string parentPath)
+        internal static int DeleteVirtualDirectory(string appCmd, string siteName, string vDirName, string parentPath)
         {
             return RunAppCmd(appCmd, "delete app " + Quote(siteName + VirtualPath(parentPath, vDirName)));
         }

@@ -12,10 +12,10 @@ namespace SetupHelper
 
         /// <summary>
         /// Turns each web application of the module on or off as its Enabled flag says: the IIS
-        /// application named as on the page whose folder lies in moduleName serves its pages when
+        /// application named as on the page whose folder lies in moduleFolder serves its pages when
         /// enabled and nothing when disabled. Returns 0, or IISHelper.ERR_FAILED when IIS refused one.
         /// </summary>
-        internal static int EnableWebApps(string moduleName, string iniFile)
+        internal static int EnableWebApps(string moduleFolder, string iniFile)
         {
             string section = Program.WizardPageId.MaxConfigureVirtualApps.ToString();
             int result = 0;
@@ -29,7 +29,7 @@ namespace SetupHelper
                 {
                     continue;
                 }
-                foreach (string appName in IISHelper.FindApplications(name, moduleName))
+                foreach (string appName in IISHelper.FindApplications(name, moduleFolder))
                 {
                     if (IISHelper.SetAccessPolicy(appName, enabled ? IISHelper.AccessEnabled : IISHelper.AccessDisabled) != 0)
                     {

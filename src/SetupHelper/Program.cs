@@ -29,11 +29,7 @@ namespace SetupHelper
         {
             get
             {
-                string INIFile;
-
-                INIFile = String.Format("{0}\\{1}", Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "Results.ini");
-
-                return INIFile;
+                return String.Format("{0}\\{1}", Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "Results.ini");
             }
         }
 
@@ -167,12 +163,12 @@ namespace SetupHelper
                     {
                         if (args.Length > 2)
                         {
-                            String moduleName = args[2];
+                            String moduleFolder = args[2];
 
                             //Remove last character if it is a double quote mark
-                            if (moduleName.EndsWith("\""))
+                            if (moduleFolder.EndsWith("\""))
                             {
-                                moduleName = moduleName.Substring(0, moduleName.Length - 1);
+                                moduleFolder = moduleFolder.Substring(0, moduleFolder.Length - 1);
                             }
 
                             String iniFile = INIHelper.GetIniFile(WizardPageId.MaxConfigureVirtualApps);
@@ -181,7 +177,7 @@ namespace SetupHelper
                             // does nothing and still returns 0.
                             if (File.Exists(iniFile))
                             {
-                                MaxWebAppHelper.EnableWebApps(moduleName, iniFile);
+                                MaxWebAppHelper.EnableWebApps(moduleFolder, iniFile);
                             }
                         }
                     }
@@ -195,11 +191,11 @@ namespace SetupHelper
                             {
                                 String serviceName = args[3];
                                 String operateWhenService = "RunningDetection";
-                                String methodName = "WinSvses";
+                                String configName = "WinSvses";
                                 Boolean waitCustomPage = true;
 
 
-                                // Optional arguments are positional. To set methodName,
+                                // Optional arguments are positional. To set configName,
                                 // operateWhenService must also be given, and so on for the later
                                 // ones.
                                 if (args.Length > 4)
@@ -209,17 +205,17 @@ namespace SetupHelper
 
                                 if (args.Length > 5)
                                 {
-                                    methodName = args[5];
+                                    configName = args[5];
                                 }
 
                                 if (args.Length > 6)
                                 {
                                     // Any value other than a case-insensitive "true" turns waiting
                                     // off, so a typo disables it rather than failing.
-                                    waitCustomPage = (String.Compare(args[6], "true", true) == 0 ? true : false);
+                                    waitCustomPage = String.Compare(args[6], "true", true) == 0;
                                 }
 
-                                ServiceHelper.StopWindowsServices(serviceName, operateWhenService, methodName, waitCustomPage);
+                                ServiceHelper.StopWindowsServices(serviceName, operateWhenService, configName, waitCustomPage);
                             }
                             else if (String.Compare(args[2], "start", true) == 0)
                             {
@@ -229,7 +225,7 @@ namespace SetupHelper
 
                                 if (args.Length > 4)
                                 {
-                                    waitCurrentCustomPage = (String.Compare(args[4], "true", true) == 0 ? true : false);
+                                    waitCurrentCustomPage = String.Compare(args[4], "true", true) == 0;
                                 }
 
                                 ServiceHelper.ResumeWindowsServices(configName, waitCurrentCustomPage);
@@ -290,7 +286,7 @@ namespace SetupHelper
                                 dirPath = dirPath.Substring(0, dirPath.Length - 1);
                             }
 
-                            result = IISHelper.CreateVirtualDirectory3(null, siteName, vDirName, dirPath, "");
+                            result = IISHelper.CreateVirtualDirectory(null, siteName, vDirName, dirPath, "");
                         }
                         else
                         {
@@ -304,7 +300,7 @@ namespace SetupHelper
                             String siteName = args[2];
                             String vDirName = args[3];
 
-                            result = IISHelper.DeleteVirtualDirectory2(null, siteName, vDirName, "");
+                            result = IISHelper.DeleteVirtualDirectory(null, siteName, vDirName, "");
                         }
                         else
                         {
@@ -413,61 +409,61 @@ namespace SetupHelper
                     }
                     else if (String.Compare(taskName, CommandId.InstallReportingService.ToString(), true) == 0)
                     {
-                        String assemblyFile = "";
-                        String exeFile = "";
-                        String extensionName = "";
-                        String extensionCSVFile = "";
-                        bool installForClient = false;
+                        String instanceName = "";
+                        String reportServerUrl = "";
+                        String maxAuthServerUrl = "";
+                        String setupVersion = "";
+                        bool useSSL = false;
 
                         // The three leading values are read only together. With four arguments or
                         // fewer, all three stay empty and are still passed on.
                         if (args.Length > 4)
                         {
-                            assemblyFile = args[2];
-                            exeFile = args[3];
-                            extensionName = args[4];
+                            instanceName = args[2];
+                            reportServerUrl = args[3];
+                            maxAuthServerUrl = args[4];
                         }
                         
                         if (args.Length > 5)
                         {
-                            installForClient = System.Convert.ToBoolean(args[5]);
+                            useSSL = System.Convert.ToBoolean(args[5]);
                         }
                         
                         if (args.Length > 6)
                         {
-                            extensionCSVFile = args[6];
+                            setupVersion = args[6];
                         }
 
-                        result = ReportingServiceHelper.InstallMaximizerExtensionModules(assemblyFile, exeFile, extensionName, installForClient,extensionCSVFile);
+                        result = ReportingServiceHelper.InstallMaximizerExtensionModules(instanceName, reportServerUrl, maxAuthServerUrl, useSSL,setupVersion);
                     }
                     else if (String.Compare(taskName, CommandId.UninstallReportingService.ToString(), true) == 0)
                     {
-                        String exeFile = "";
-                        String extensionName = "";
+                        String instanceName = "";
+                        String setupVersion = "";
 
                         if (args.Length > 2)
                         {
-                            exeFile = args[2];
+                            instanceName = args[2];
                         }
 
                         if (args.Length > 3)
                         {
-                            extensionName = args[3];
+                            setupVersion = args[3];
                         }
 
-                        result = ReportingServiceHelper.UninstallMaximizerExtensionModules(exeFile, extensionName);
+                        result = ReportingServiceHelper.UninstallMaximizerExtensionModules(instanceName, setupVersion);
                     }
                     //Call to query localized account names.
                     else if (String.Compare(taskName, CommandId.GetLocalizedAccountNames.ToString(), true) == 0)
                     {
-                        String domainUser = "";
+                        String outputFile = "";
 
                         if (args.Length > 2)
                         {
-                            domainUser = args[2];
+                            outputFile = args[2];
                         }
 
-                        result = ACLHelper.GetLocalizedAccountNames(domainUser);
+                        result = ACLHelper.GetLocalizedAccountNames(outputFile);
                     }
 
                 }

@@ -452,7 +452,7 @@ namespace SetupHelper
                 ManagementBaseObject grantInfo = null;
                 ManagementBaseObject grantResult = null;
                 grantInfo = serverClass.GetMethodParameters("GenerateDatabaseRightsScript");
-                grantInfo["DatabaseName"] = ReportServerDatabaseName; ;
+                grantInfo["DatabaseName"] = ReportServerDatabaseName;
                 // The rights are granted to the account returned by Helper.GetSystemAccountName.
                 // That must be the account the report service runs under, or it cannot open the
                 // database.

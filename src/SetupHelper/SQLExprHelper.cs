@@ -479,10 +479,10 @@ namespace SetupHelper
             clp.Add(new SQLPara_GeneralNoValue(SQLParaDef.QuietSimple, SQLParaCategory.Control));
 
             List<SQLPara> finalPara = GetFinalSetupParameters(clp, paraList);
-            int i = ExecSetup(setupFile, GetSetupArgs(finalPara), printArgsOnly);
+            int exitCode = ExecSetup(setupFile, GetSetupArgs(finalPara), printArgsOnly);
             // Report server is configured separately only when it is installed without the engine
             // in this run; a negative exit code skips this.
-            if (i >= 0 && features.Values.Contains(SQLFeature.RS) && !features.Values.Contains(SQLFeature.SQLEngine))
+            if (exitCode >= 0 && features.Values.Contains(SQLFeature.RS) && !features.Values.Contains(SQLFeature.SQLEngine))
             {
                 //need to start configure report server
                 BackgroundWorker bw = new BackgroundWorker();
@@ -495,7 +495,7 @@ namespace SetupHelper
                     System.Windows.Forms.MessageBox.Show("The SQL Server Reporting Services cannot be configured properly this time.\nPlease run the Reporting Services Configuration Manager later.", "Reporting Services Configuration", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
                 }
             }
-            return i;
+            return exitCode;
         }
         static void rsCfgWorker_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
         {

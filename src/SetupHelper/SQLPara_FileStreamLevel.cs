@@ -19,8 +19,7 @@ namespace SetupHelper
             {
                 // Non-numeric or null input throws here and falls back to EnableForSQL; a number
                 // outside 0 to 3 is cast without any range check.
-                int i = Convert.ToInt32(level);
-                Level = (FileStreamLevelDef)i;
+                Level = (FileStreamLevelDef)Convert.ToInt32(level);
             }
             catch
             {

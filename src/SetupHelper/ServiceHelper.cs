@@ -24,10 +24,10 @@ namespace SetupHelper
         /// serviceName is one service name or several separated by commas (or semicolons). Errors are
         /// logged and the remaining services are still handled.
         /// </summary>
-        internal static void StopWindowsServices(string serviceName, string operateWhenService, string methodName, bool waitCustomPage)
+        internal static void StopWindowsServices(string serviceName, string operateWhenService, string configName, bool waitCustomPage)
         {
             string[] names = serviceName.Split(new char[] { ',', ';' }, StringSplitOptions.RemoveEmptyEntries);
-            List<string> remembered = GetServices(methodName);
+            List<string> remembered = GetServices(configName);
             FrmProgressBar frm = waitCustomPage ? ShowWaitPage("Stopping services") : null;
 
             for (int i = 0; i < names.Length; i++)
@@ -59,7 +59,7 @@ namespace SetupHelper
                     Log.LogEntry(ex);
                 }
             }
-            INIHelper.WriteValue(Program.RunningINIFile, methodName, Key_Services, string.Join(",", remembered.ToArray()));
+            INIHelper.WriteValue(Program.RunningINIFile, configName, Key_Services, string.Join(",", remembered.ToArray()));
             CloseWaitPage(frm);
         }
 

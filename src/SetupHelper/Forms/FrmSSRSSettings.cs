@@ -67,8 +67,7 @@ namespace SetupHelper.Forms
     {
       for (int i = 0; i < args.Length; i++)
       {
-        string v = args[i];
-        if (v == "/u") { m_SilentInstall = true; continue; }
+        if (args[i] == "/u") { m_SilentInstall = true; }
         
       }
     }
@@ -186,10 +185,10 @@ namespace SetupHelper.Forms
       else
       {
         bool isInstalled = false;
-        foreach (object i in cbInst.Items)
+        foreach (object inst in cbInst.Items)
         {
           // The instance name is matched without regard to case.
-          if (string.Compare(i.ToString(), "VALRARIA", true) == 0)
+          if (string.Compare(inst.ToString(), "VALRARIA", true) == 0)
           {
             try
             {                           

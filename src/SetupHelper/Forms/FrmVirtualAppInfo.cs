@@ -171,32 +171,32 @@ namespace SetupHelper.Forms
 		protected override bool ValidateInput()
 		{
 			String errText = null;
-			if (String.IsNullOrEmpty(txtEmployeeName.Text.Trim()) == true)
+			if (String.IsNullOrEmpty(txtEmployeeName.Text.Trim()))
 			{
 				errText = String.Format("{0} name cannot be blank.", "Valraria Web Access");
 			}
 
-			if (errText == null && String.IsNullOrEmpty(txtAdminName.Text.Trim()) == true)
+			if (errText == null && String.IsNullOrEmpty(txtAdminName.Text.Trim()))
 			{
 				errText = String.Format("{0} name cannot be blank.", "Web Access Administrator");
 			}
 
-			if (errText == null && String.IsNullOrEmpty(txtCustomerName.Text.Trim()) == true)
+			if (errText == null && String.IsNullOrEmpty(txtCustomerName.Text.Trim()))
 			{
 				errText = String.Format("{0} name cannot be blank.", "Customer Access");
 			}
 
-			if (errText == null && String.IsNullOrEmpty(txtPartnerName.Text.Trim()) == true)
+			if (errText == null && String.IsNullOrEmpty(txtPartnerName.Text.Trim()))
 			{
 				errText = String.Format("{0} name cannot be blank.", "Partner Access");
 			}
 
-			if (errText == null && String.IsNullOrEmpty(txtWirelessName.Text.Trim()) == true)
+			if (errText == null && String.IsNullOrEmpty(txtWirelessName.Text.Trim()))
 			{
 				errText = String.Format("{0} name cannot be blank.", "Wireless Access");
 			}
 
-			if (errText == null && m_Edition == DorviRaEdition.Enterprise && String.IsNullOrEmpty(txtReporterName.Text.Trim()) == true)
+			if (errText == null && m_Edition == DorviRaEdition.Enterprise && String.IsNullOrEmpty(txtReporterName.Text.Trim()))
 			{
 				errText = String.Format("{0} name cannot be blank.", "Reporter");
 			}
