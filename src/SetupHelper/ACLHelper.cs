@@ -156,12 +156,12 @@ namespace SetupHelper
                     IADsAccessControlList dacl = (IADsAccessControlList) securityDescriptor.DiscretionaryAcl;
                     // Only the first access-allowed ACE whose trustee is userName, with or without
                     // its domain ("DOMAIN\userName"), is removed. Deny ACEs are kept.
-                    foreach (IADsAccessControlEntry acl in dacl)
+                    foreach (IADsAccessControlEntry ace in dacl)
                     {
                         // If an ACE already exists for the specified user, remove it first 
-                        if ((acl.Trustee == userName || acl.Trustee.EndsWith("\\" + userName)) && (acl.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
+                        if ((ace.Trustee == userName || ace.Trustee.EndsWith("\\" + userName)) && (ace.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
                         {
-                            dacl.RemoveAce(acl);
+                            dacl.RemoveAce(ace);
                             // Stops enumerating right after the list is changed. Any further
                             // matching ACEs stay in place next to the new one.
                             break;
@@ -169,15 +169,15 @@ namespace SetupHelper
                     }
 
                     // Add the new ACE for the specified user
-                    IADsAccessControlEntry newAcl = new AccessControlEntryClass();
-                    newAcl.Trustee = userName;
+                    IADsAccessControlEntry newAce = new AccessControlEntryClass();
+                    newAce.Trustee = userName;
                     // No inheritance flags, so the ACE applies only to this file.
-                    newAcl.AceFlags = 0;
+                    newAce.AceFlags = 0;
                     // A mask of 0 still adds an ACE that grants nothing. This replaces the user's
                     // earlier allowed entry with an empty one.
-                    newAcl.AccessMask = GetAccessMask(accessMaskStr);
+                    newAce.AccessMask = GetAccessMask(accessMaskStr);
 
-                    dacl.AddAce(newAcl);
+                    dacl.AddAce(newAce);
                     // The changed list is assigned back so that the descriptor written below
                     // carries it.
                     securityDescriptor.DiscretionaryAcl = dacl;
@@ -228,31 +228,31 @@ namespace SetupHelper
                     IADsAccessControlList dacl = (IADsAccessControlList) securityDescriptor.DiscretionaryAcl;
                     // Same rule as for files: only the first matching allowed ACE is removed, and
                     // the loop ends after the change.
-                    foreach (IADsAccessControlEntry acl in dacl)
+                    foreach (IADsAccessControlEntry ace in dacl)
                     {
                         // If an ACE already exists for the specified user, remove it first 
-                        if ((acl.Trustee == userName || acl.Trustee.EndsWith("\\" + userName)) && (acl.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
+                        if ((ace.Trustee == userName || ace.Trustee.EndsWith("\\" + userName)) && (ace.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
                         {
-                            dacl.RemoveAce(acl);
+                            dacl.RemoveAce(ace);
                             break;
                         }
                     }
 
                     // Add the new ACE for the specified user
-                    IADsAccessControlEntry newAcl = new AccessControlEntryClass();
-                    newAcl.Trustee = userName;
+                    IADsAccessControlEntry newAce = new AccessControlEntryClass();
+                    newAce.Trustee = userName;
                     // By default the ACE covers the folder only. Child files and subfolders keep
                     // what they already have.
-                    newAcl.AceFlags = 0;
-                    newAcl.AccessMask = GetAccessMask(accessMaskStr);
+                    newAce.AceFlags = 0;
+                    newAce.AccessMask = GetAccessMask(accessMaskStr);
                     // Object inherit plus container inherit makes files and subfolders below
                     // inherit the ACE. Existing explicit ACEs on them are not touched.
                     if (includeSubFolder)
                     {
                         // applies to the allowing of subdir
-                        newAcl.AceFlags = OBJECT_INHERIT_ACE | CONTAINER_INHERIT_ACE;
+                        newAce.AceFlags = OBJECT_INHERIT_ACE | CONTAINER_INHERIT_ACE;
                     }
-                    dacl.AddAce(newAcl);
+                    dacl.AddAce(newAce);
                     securityDescriptor.DiscretionaryAcl = dacl;
 
                     // Set the security descriptor on the NTFS file.
@@ -298,29 +298,29 @@ namespace SetupHelper
                     IADsAccessControlList dacl = (IADsAccessControlList) securityDescriptor.DiscretionaryAcl;
                     // Only the first allowed ACE whose trustee is userName (or DOMAIN\userName) is
                     // removed before the new one is added.
-                    foreach (IADsAccessControlEntry acl in dacl)
+                    foreach (IADsAccessControlEntry ace in dacl)
                     {
                         // If an ACE already exists for the specified user, remove it first 
-                        if ((acl.Trustee == userName || acl.Trustee.EndsWith("\\" + userName)) && (acl.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
+                        if ((ace.Trustee == userName || ace.Trustee.EndsWith("\\" + userName)) && (ace.AceType == (int) ADS_ACETYPE_ENUM.ADS_ACETYPE_ACCESS_ALLOWED))
                         {
-                            dacl.RemoveAce(acl);
+                            dacl.RemoveAce(ace);
                             break;
                         }
                     }
 
                     // Add the new ACE for the specified user
-                    IADsAccessControlEntry newAcl = new AccessControlEntryClass();
-                    newAcl.Trustee = userName;
-                    newAcl.AceFlags = 0;
-                    newAcl.AccessMask = GetAccessMask(accessMaskStr);
+                    IADsAccessControlEntry newAce = new AccessControlEntryClass();
+                    newAce.Trustee = userName;
+                    newAce.AceFlags = 0;
+                    newAce.AccessMask = GetAccessMask(accessMaskStr);
                     // With these flags, subkeys inherit the ACE. Without them it applies to this
                     // key only.
                     if (includeSubKeys)
                     {
-                        newAcl.AceFlags = OBJECT_INHERIT_ACE | CONTAINER_INHERIT_ACE;
+                        newAce.AceFlags = OBJECT_INHERIT_ACE | CONTAINER_INHERIT_ACE;
                     }
 
-                    dacl.AddAce(newAcl);
+                    dacl.AddAce(newAce);
                     securityDescriptor.DiscretionaryAcl = dacl;
 
                     // Set the security descriptor on the registry key.
